@@ -4,7 +4,7 @@ Partial Public Class Figure
     ''' Adds a construction of kind s from three figure points. If a matching one already exists, it
     ''' is made visible instead. Points are matched by their order field, not by coordinates.
     ''' </summary>
-    Overloads Sub Add_Objet(ByVal s As String,
+    Sub Add_Objet(ByVal s As String,
                             ByVal point_1 As Point_Figure,
                             ByVal point_2 As Point_Figure,
                             ByVal point_3 As Point_Figure)
@@ -490,7 +490,7 @@ Partial Public Class Figure
     ''' Builds a polygon from consecutive points of pS as n = Count - 1 sides. The last point of pS
     ''' is joined to the first by order, not by coordinates.
     ''' </summary>
-    Overloads Sub Add_Objet(ByVal s As String,
+    Sub Add_Objet(ByVal s As String,
                             ByVal pS As Point_Figure_S,
                             Optional ByVal p0 As Point_Figure = Nothing)
 

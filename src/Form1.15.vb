@@ -301,7 +301,7 @@ Partial Public Class Form1
                     Dim first_point As Point_Figure = myfigure.points(o.point_debut + 1)
                     Dim second_point As Point_Figure = myfigure.points(o.point_debut + 2)
                     Dim third_point As Point_Figure = myfigure.points(o.point_debut + 3)
-                    Dim Pcercle As Point_Figure = Get_Circle_Center(first_point, second_point, third_point)
+                    Dim Pcercle As Point_Figure = myfigure.Get_Circle_Center(first_point, second_point, third_point)
                     Pcercle = New Point_Figure(Pcercle)
                     Dim CP_ As New Vecteur(C_, Pcercle)
 

@@ -315,4 +315,44 @@ Partial Public Class Figure
     End Sub
 
 
+    ''' <summary>
+    ''' False when objet n already has an image by transformation s of parameter param: an objet
+    ''' of its type whose points are, one by one, the image points recorded for n's points. True
+    ''' otherwise, n out of range included.
+    ''' </summary>
+    Private Function check_duplicate(ByVal n As Integer, ByVal param As Integer, ByVal s As String) As Boolean
+        If n < 1 Or n > objets.Count Then Return True
+        Dim o As Objet = objets(n)
+        Dim m As Objet
+        Dim meme As Boolean
+        For i As Integer = 1 To objets.Count
+            m = objets(i)
+            If i <> n And m.type = o.type And m.point_fin - m.point_debut = o.point_fin - o.point_debut Then
+                meme = True
+                For k As Integer = 0 To o.point_fin - o.point_debut
+                    If meme And image_order(points(o.point_debut + k).order, param, s) <> points(m.point_debut + k).order Then meme = False
+                Next
+                If meme Then Return False
+            End If
+        Next
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' The order of the recorded image of point source by transformation s of parameter param, 0
+    ''' when there is none.
+    ''' </summary>
+    Private Function image_order(ByVal source As Integer, ByVal param As Integer, ByVal s As String) As Integer
+        Dim t As Objet
+        For i As Integer = 1 To objets.Count
+            t = objets(i)
+            If t.type = "point" And t.transform.objets.Count >= 2 Then
+                If t.transform.objets(1).type = s And t.transform.objets(1).order = param And t.transform.objets(2).order = source Then
+                    Return points(t.point_debut).order
+                End If
+            End If
+        Next
+        Return 0
+    End Function
+
 End Class
