@@ -387,8 +387,8 @@ Partial Public Class Form1
                         Redraw_Figure()
                     End If
 
-                    ' ok marks transformations, which have already redrawn the whole figure, so
-                    ' the partial drawing at the end is skipped.
+                    ' ok marks transformations. They add several objects, so the whole figure is
+                    ' redrawn onto the image at the end instead of the partial drawing.
                     ok = True
 
                 Case "draw_homothetie"
@@ -692,7 +692,7 @@ Partial Public Class Form1
 
             If myfigure.objets.Count = 1 Then
 
-                Redraw_Figure()
+                Redraw_Figure(True)
 
             Else
 
@@ -705,7 +705,7 @@ Partial Public Class Form1
                     ' added last object is drawn.
                     If N = myfigure.objets.Count Or myfigure.objets.Item(myfigure.objets.Count).couleur_remplissage <> Nothing Then
 
-                        Redraw_Figure()
+                        Redraw_Figure(True)
 
                     Else
 
@@ -720,6 +720,10 @@ Partial Public Class Form1
                 End If
 
             End If
+
+        ElseIf ok Then
+
+            Redraw_Figure(True)
 
         End If
 

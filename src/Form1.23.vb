@@ -104,7 +104,7 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub Draw_Object_image(ByVal o As Objet)
         Dim p As Point_Figure
-        Draw_Object(o, True, "", False)
+        Draw_Object(o, True, "", True)
         For j As Integer = o.point_debut To o.point_fin
             p = myfigure.points(j)
             If p.visible And Not p.construction And Not p.infinite And Not p.absent Then

@@ -346,10 +346,14 @@ Partial Public Class MDIParent1
         Next
     End Sub
 
-    Private Sub MDIParent1_Load(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub MDIParent1_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
         ' Uses the same operation name as SélectionnerToolStripMenuItem_Click, so the selection
-        ' tool is the starting operation.
+        ' tool is the starting operation. The attributes are those of the items checked at start.
         type_d_operation = "selectionner"
+        type_trait = "normal"
+        epaisseur_trait = "normal"
+        couleur_trait = "defaut"
+        couleur_remplissage = "defaut"
     End Sub
 
     ''' <summary>
