@@ -44,7 +44,41 @@ Public Class Fenetre
         Return CType(f.myimage, Bitmap).GetPixel(x, y)
     End Function
 
+    ''' <summary>
+    ''' Answers the next message boxes the program shows with the button of that result, as a user
+    ''' would, and keeps their texts in messages.
+    ''' </summary>
+    Public messages As New List(Of String)
+    Private WithEvents reponse As Timer
+    Private resultat As DialogResult
+
+    Public Sub Repondre(ByVal r As DialogResult)
+        resultat = r
+        reponse = New Timer
+        reponse.Interval = 100
+        reponse.Enabled = True
+    End Sub
+
+    Private Sub reponse_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles reponse.Tick
+        For Each boite As Form In Application.OpenForms
+            If boite.GetType().Name.Contains("MessageBox") Then
+                For Each champ As FieldInfo In boite.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance)
+                    If champ.FieldType Is GetType(String) Then messages.Add(champ.GetValue(boite))
+                Next
+                For Each c As Control In boite.Controls
+                    If TypeOf c Is Button AndAlso c.Text = resultat.ToString() Then
+                        CType(c, Button).PerformClick()
+                        Exit Sub
+                    End If
+                Next
+                boite.Close()
+                Exit Sub
+            End If
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
+        If reponse IsNot Nothing Then reponse.Dispose()
         main.Dispose()
     End Sub
 End Class
