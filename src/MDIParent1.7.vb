@@ -228,14 +228,15 @@ Partial Public Class MDIParent1
         TraceToolStripMenuItem.Checked = True
         ' "trace" is a mode value beyond those listed at the top of the class.
         type_d_operation = "trace"
-        ' Nothing in this class sets trace_on back to False.
+        ' RAZ Trace sets trace_on back to False.
         trace_on = True
     End Sub
 
     Private Sub RAZTraceToolStripMenuItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles RAZTraceToolStripMenuItem.Click
 
-        ' Only the menu check is cleared. type_d_operation and trace_on keep their values.
+        ' The menu check and trace_on are cleared. type_d_operation keeps its value.
         TraceToolStripMenuItem.Checked = False
+        trace_on = False
 
         Dim mychild As Form1 = New Form1
         Try
