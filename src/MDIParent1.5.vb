@@ -19,7 +19,7 @@ Partial Public Class MDIParent1
             ' next line throws, and the Catch shows the error message.
             Output = ActiveMdiChild
             Nom_Du_Fichier = Output.Text
-            If Nom_Du_Fichier.Contains(":\") = True Then
+            If Nom_Du_Fichier.Contains(":\") = True Or Nom_Du_Fichier.StartsWith("/") Then
                 ' save_figure only appends, so the old file has to be deleted first or the new
                 ' figure would be added after the old content. If the file is gone from disk,
                 ' DeleteFile throws and the Catch shows the error without saving.

@@ -143,14 +143,15 @@ Partial Public Class MDIParent1
 
     Public Sub save_form(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
         Dim mychild As Form1 = New Form1
-        mychild = Me.ActiveMdiChild
+        ' The window being closed, which is not always the active child.
+        mychild = sender
         Dim reponse As MsgBoxResult = MsgBox("Sauvegarder le(s) fichier(s) avant de fermer ?", MsgBoxStyle.YesNo, "Message GDL 1.5")
         If (reponse = MsgBoxResult.Yes And files_open >= 1) Then
             Try
                 Dim DirName As String = mychild.Text
-                ' A title holding ":\" is taken as the path the figure was already saved to; any
-                ' other title goes through the Save dialog.
-                If DirName.Contains(":\") Then
+                ' A title holding ":\" or starting with "/" is taken as the path the figure was
+                ' already saved to; any other title goes through the Save dialog.
+                If DirName.Contains(":\") Or DirName.StartsWith("/") Then
                     ' The old file is deleted before save_figure writes. A failure in save_figure
                     ' leaves no file at that path. DeleteFile throws if the file is gone, which
                     ' lands in the Catch.
