@@ -276,7 +276,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ExitToolsStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click
-        Application.Exit()
+        Me.Close()
     End Sub
 
 
