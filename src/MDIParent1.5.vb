@@ -338,11 +338,11 @@ Partial Public Class MDIParent1
             If ans = MsgBoxResult.Yes Then
                 SaveToolStripMenuItem_Click(sender, e)
             End If
-            ' The window is closed even when the user answers No or the save fails.
+            ' The window is closed even when the user answers No or the save fails; file_saving
+            ' keeps its own FormClosing from asking a second time.
+            file_saving = True
             frm.Close()
-            ' One decrement per closed window keeps the counter in step with the windows closed
-            ' here.
-            files_open = files_open - 1
+            file_saving = False
         Next
     End Sub
 
