@@ -77,8 +77,44 @@ Public Class Fenetre
         Next
     End Sub
 
+    ''' <summary>
+    ''' Answers the next file dialog (Ouvrir, Enregistrer) with this path, as a user would type it.
+    ''' </summary>
+    Private WithEvents dialogue As Timer
+    Private chemin As String
+
+    Public Sub Choisir(ByVal fichier As String)
+        chemin = fichier
+        dialogue = New Timer
+        dialogue.Interval = 100
+        dialogue.Enabled = True
+    End Sub
+
+    Private Sub dialogue_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles dialogue.Tick
+        For Each boite As Form In Application.OpenForms
+            Dim nom As ComboBox = Nothing, bouton As Button = Nothing
+            Dim pile As New Stack(Of Control)
+            pile.Push(boite)
+            While pile.Count > 0
+                Dim c As Control = pile.Pop()
+                If TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then nom = c
+                If TypeOf c Is Button AndAlso (c.Text = "Open" Or c.Text = "Save") Then bouton = c
+                For Each enfant As Control In c.Controls
+                    pile.Push(enfant)
+                Next
+            End While
+            If nom IsNot Nothing And bouton IsNot Nothing Then
+                dialogue.Enabled = False
+                nom.Text = chemin
+                bouton.PerformClick()
+                Exit Sub
+            End If
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         If reponse IsNot Nothing Then reponse.Dispose()
+        If dialogue IsNot Nothing Then dialogue.Dispose()
         main.Dispose()
     End Sub
 End Class
