@@ -19,7 +19,7 @@ Partial Public Class MDIParent1
             ' next line throws, and the Catch shows the error message.
             Output = ActiveMdiChild
             Nom_Du_Fichier = Output.Text
-            If Nom_Du_Fichier.Contains(":\") = True Then
+            If Nom_Du_Fichier.Contains(":\") = True Or Nom_Du_Fichier.StartsWith("/") Then
                 ' save_figure only appends, so the old file has to be deleted first or the new
                 ' figure would be added after the old content. If the file is gone from disk,
                 ' DeleteFile throws and the Catch shows the error without saving.
@@ -276,7 +276,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub ExitToolsStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click
-        Application.Exit()
+        Me.Close()
     End Sub
 
 
@@ -338,11 +338,11 @@ Partial Public Class MDIParent1
             If ans = MsgBoxResult.Yes Then
                 SaveToolStripMenuItem_Click(sender, e)
             End If
-            ' The window is closed even when the user answers No or the save fails.
+            ' The window is closed even when the user answers No or the save fails; file_saving
+            ' keeps its own FormClosing from asking a second time.
+            file_saving = True
             frm.Close()
-            ' One decrement per closed window keeps the counter in step with the windows closed
-            ' here.
-            files_open = files_open - 1
+            file_saving = False
         Next
     End Sub
 
