@@ -18,7 +18,7 @@ Partial Public Class Form1
     Dim objet_supprime As Boolean
     Dim obj_sel As Objet
     Dim pt, p_debut As Point_Figure
-    If objects_selected.objets.Count = 1 AndAlso (objects_selected.objets(1).type = "nombre" Or objects_selected.objets(1).type = "texte" Or objects_selected.objets(1).type = "etiquette" Or objects_selected.objets(1).type = "distance" Or objects_selected.objets(1).type = "aire") Then
+    If objects_selected.objets.Count = 1 AndAlso (objects_selected.objets(1).type = "nombre" Or objects_selected.objets(1).type = "texte" Or objects_selected.objets(1).type = "etiquette" Or objects_selected.objets(1).type = "distance" Or objects_selected.objets(1).type = "aire" Or objects_selected.objets(1).type = "angle") Then
       k = objects_selected.objets(1).order
       'suppress text
       'remove from list
@@ -33,11 +33,13 @@ Partial Public Class Form1
       etiquettes.Item(k).dispose()
       etiquettes.Remove(k)
       Label_etiquette.Text = ""
+      b_mousedown_aire_angle_distance = False
       ' Only a distance goes on to the general deletion. The other single label types return here
-      ' without redrawing.
-      If objects_selected.objets.Item(1).type <> "distance" Then GoTo end_sub
+      ' without redrawing, with the selection emptied.
+      If objects_selected.objets.Item(1).type <> "distance" Then objects_selected = New Objet_S : GoTo end_sub
 
       'recalculate position
+      h = objects_selected.objets(1).ordre_attache
       objects_selected = New Objet_S
       objects_selected.objets.Add(myfigure.objets.Item(h))
 
@@ -142,8 +144,8 @@ Partial Public Class Form1
             End If
           End With
         Next
-        'suppress invisible label
-        If i > 0 And Not (.selected) Then
+        'suppress invisible label (unless the point loop above already did, marking it -2)
+        If i > 0 And Not (.selected) AndAlso myfigure.objets.Item(i).order <> -2 Then
           delete_label_aire_distance(i)
           myfigure.objets.Item(i).order = -2
         End If

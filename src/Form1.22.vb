@@ -41,7 +41,7 @@ Partial Public Class Form1
             Show_Pannel_Point(close_points.points.Item(1)) 'CACH/SUPPR 
             Release_Label_Message()
         ElseIf WhatMessage = "ThisObject" Then
-            Dim courant_objet As Objet
+            Dim courant_objet As Object
             Dim j As Integer
             Dim nombre_segment As Integer
             courant_objet = close_objects.objets.Item(1)

@@ -409,13 +409,13 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Same as delete_label_etiquette, but only for "distance" and "aire" labels.
+    ''' Same as delete_label_etiquette, but only for "distance", "aire" and "angle" labels.
     ''' </summary>
     Private Sub delete_label_aire_distance(ByVal ordre_attache As Integer)
         Dim etiquette_courante As Etiquette
         For n As Integer = 1 To myfigure.etiquettes.Count
             etiquette_courante = CType(myfigure.etiquettes(n), Etiquette)
-            If etiquette_courante.ordre_attache = ordre_attache And (etiquette_courante.type = "distance" Or etiquette_courante.type = "aire") Then
+            If etiquette_courante.ordre_attache = ordre_attache And (etiquette_courante.type = "distance" Or etiquette_courante.type = "aire" Or etiquette_courante.type = "angle") Then
                 myfigure.etiquettes.Remove(n)
                 etiquettes(n).dispose()
                 etiquettes.Remove(n)
@@ -427,7 +427,7 @@ Partial Public Class Form1
         Next
         For n As Integer = 1 To myfigure.etiquettes.Count
             etiquette_courante = CType(myfigure.etiquettes(n), Etiquette)
-            If etiquette_courante.ordre_attache > ordre_attache And (etiquette_courante.type = "distance" Or etiquette_courante.type = "aire") Then
+            If etiquette_courante.ordre_attache > ordre_attache And (etiquette_courante.type = "distance" Or etiquette_courante.type = "aire" Or etiquette_courante.type = "angle") Then
                 myfigure.etiquettes(n).ordre_attache = myfigure.etiquettes(n).ordre_attache - 1
             End If
         Next
