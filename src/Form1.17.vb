@@ -29,7 +29,9 @@ Partial Public Class Form1
                     allow_selection = False
                 End If
 
-                myparent = DirectCast(myfigure.points(myobjet.order).o, Objet)
+                ' point_debut is the point's index, for a clicked point as for a "point" objet, whose
+                ' order is its index among the objets.
+                myparent = DirectCast(myfigure.points(myobjet.point_debut).o, Objet)
                 ' cas cercle 3 points
                 If (myparent.type = "cercle_3_points" And myobjet.order = myfigure.points(myparent.point_debut).order) Then
                     allow_selection = False
@@ -52,12 +54,12 @@ Partial Public Class Form1
 
                     ' myparent was replaced by the polygon above, so it is reset to the point's
                     ' own parent before comparing ordre_parent.
-                    myparent = DirectCast(myfigure.points(myobjet.order).o, Objet)
+                    myparent = DirectCast(myfigure.points(myobjet.point_debut).o, Objet)
                     ' If another selected point belongs to the same regular polygon, each of them
                     ' is locked.
                     For j As Integer = 1 To o_s.objets.Count
                         myobjet2 = DirectCast(o_s.objets(j), Objet)
-                        myparent2 = DirectCast(myfigure.points(myobjet2.order).o, Objet)
+                        myparent2 = DirectCast(myfigure.points(myobjet2.point_debut).o, Objet)
                         If myparent2.type_parent = "polygone_r" And j <> i Then
                             If myparent2.ordre_parent = myparent.ordre_parent Then
                                 allow_selection = False
