@@ -233,7 +233,7 @@ Partial Public Class Figure
         Else
             Add_Objet(p)
             appliquer_attributs_objet()
-            Add_Homothetie(n, objets.Count, param)
+            Add_Homothetie(n, points.Count, param)
         End If
     End Sub
 
@@ -543,7 +543,7 @@ Partial Public Class Figure
         Else
             Add_Objet(p)
             appliquer_attributs_objet()
-            Add_Rotation(n, objets.Count, param)
+            Add_Rotation(n, points.Count, param)
         End If
     End Sub
 
