@@ -220,9 +220,9 @@ Partial Public Class Form1
                                     Dim angle_rotation = angle(previous_point_debut, previous_sym_p)
                                     Dim nombre_degre_rotation As Double = p.o.transform.objets(3).nombre
                                     ' nombre is in degrees. The point keeps its distance from C,
-                                    ' and its angle grows by that amount.
-                                    myfigure.points(k).xx = previous_point_debut.xx + (dist_P_C * Cos(angle_rotation + nombre_degre_rotation * PI / 180))
-                                    myfigure.points(k).yy = previous_point_debut.yy + (dist_P_C * Sin(angle_rotation + nombre_degre_rotation * PI / 180))
+                                    ' and its angle shrinks by that amount, as when it was made.
+                                    myfigure.points(k).xx = previous_point_debut.xx + (dist_P_C * Cos(angle_rotation - nombre_degre_rotation * PI / 180))
+                                    myfigure.points(k).yy = previous_point_debut.yy + (dist_P_C * Sin(angle_rotation - nombre_degre_rotation * PI / 180))
                             End Select
 
                         Case "translation", "sym_d"
