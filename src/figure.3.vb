@@ -39,7 +39,7 @@ Partial Public Class Figure
                         pS.Add_Point(points(points.Count))
                         ' p keeps the first image so it can be added again to close the outline.
                         p = points(points.Count)
-                        For i2 = 0 To m - 1
+                        For i2 = 1 To m - 1
                             'sommets de position paire
                             Add_Translation(points(.point_debut + 2 * i2), vecteur, "figure")
                             pS.Add_Point(points(points.Count))
