@@ -181,7 +181,7 @@ Partial Public Class Figure
                 If pi.transform.objets.Count <> 0 And pi.type = "point" Then
                     p_objet = pi.transform.objets.Item(1)
                     pi_pp = pi.transform.objets.Item(2)
-                    If pi_pp.order = q.order And p_objet.order = p.order Then b2 = False
+                    If pi_pp.order = q.order And p_objet.type = "sym_p" And p_objet.point_debut = p.order Then b2 = False
                 End If
             End If
         Next
