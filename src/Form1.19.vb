@@ -17,7 +17,6 @@ Partial Public Class Form1
             Label_etiquette.Top = close_objects.objets(1).yy + 3 + PictureBox1.Location.Y
             Label_etiquette.Visible = True
             Label_etiquette.BringToFront()
-            Label_etiquette.Focus()
         End If
     End Sub
 
