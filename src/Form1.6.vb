@@ -119,11 +119,11 @@ Partial Public Class Form1
 
                     End If
 
-                ' Midpoint, perpendicular bisector and distance all start from a two-ended shape.
-                ' Before the first point, a side, segment or vector can be picked whole, and
+                ' Midpoint, perpendicular bisector, distance and unit all start from a two-ended
+                ' shape. Before the first point, a side, segment or vector can be picked whole, and
                 ' WhatMessage changes to "ThisSegment". After the first point, the same shapes are
                 ' offered only as places for a point.
-                Case "draw_milieu", "draw_mediatrice", "mesure_de_distance"
+                Case "draw_milieu", "draw_mediatrice", "mesure_de_distance", "unite"
                     Select Case s
 
                         Case "cote"
