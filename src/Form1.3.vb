@@ -76,8 +76,9 @@ Partial Public Class Form1
         For n = 1 To etiquettes.Count
             p = CType(etiquettes(n), PictureBox)
             t = CType(p.Controls(0), TextBox)
-            ' Only the focused editor is handled, and only while no two-click drawing is pending.
-            If t.Focused And Not HaveFirstPoint Then
+            ' Only the editor taking the focus is handled, and only while no two-click drawing is
+            ' pending.
+            If t.ContainsFocus And Not HaveFirstPoint Then
 
                 ' The first character of the TextBox name gives the kind: n number, t text, e
                 ' label.
