@@ -5,11 +5,9 @@ Partial Public Class Form1
 #Region "Sélection et clignotement"
 
     ''' <summary>
-    ''' Adds o to the selection, without copying it, and starts the selection blink. A label
-    ''' (Etiquette) is left out: it is selected by its caption, and the blink reads Objets only.
+    ''' Adds o (an objet or a label) to the selection, without copying it, and starts the selection blink.
     ''' </summary>
     Public Sub Select_Object(ByVal o As Object)
-        If Not TypeOf o Is Objet Then Exit Sub
         objects_selected.Add_Objet(o)
         Timer_Select.Interval = time_select
         Timer_Select.Enabled = True

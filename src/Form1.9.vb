@@ -258,7 +258,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Timer_Select_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer_Select.Tick
-        Dim a As New Objet
+        Dim a As Object
         Dim myg As System.Drawing.Graphics
         myg = PictureBox1.CreateGraphics
         reglage_graphics(myg)
