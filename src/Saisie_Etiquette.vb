@@ -151,6 +151,8 @@ Public Class Saisie_Etiquette
         ' flagged as cancelled.
         MDIParent1.contenu_etiquette = ""
         MDIParent1.operation_cancelled = True
+        ' The box is gone, so a later click on the figure may open a new one.
+        CType(MDIParent1.ActiveMdiChild, Form1).SaisieEtiquetteIsDisplayed = False
     End Sub
 
     Private Sub Saisie_Etiquette_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
