@@ -3,6 +3,8 @@ Partial Public Class Form1
 
     Public Sub reinitialise_variables()
         WhatSelect = ""
+        ' The close lists are emptied below, so no prompt on them may stay pending.
+        WhatMessage = ""
         With Timer_Clignotant_o
             .Enabled = False
         End With
