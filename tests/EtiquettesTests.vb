@@ -120,7 +120,7 @@ Public Class EtiquettesTests
     End Sub
 
     <Fact>
-    Public Sub J46_etiquette_de_point()
+    Public Sub J46_etiquette_de_point_suit_le_point()
         Using w As New Fenetre
             w.main.PointLibreToolStripMenuItem.PerformClick()
             w.Clic(300, 200)
@@ -130,6 +130,8 @@ Public Class EtiquettesTests
             Assert.Equal("A", e.texte)
             Assert.Equal(p.order, e.ordre_attache)
             Assert.Equal(New Point(300, 200), w.f.etiquettes(1).Location)
+            Glisser(w, 300, 200, 350, 250)
+            Assert.Equal(New Point(350, 250), w.f.etiquettes(1).Location)
         End Using
     End Sub
 
