@@ -274,13 +274,13 @@ Partial Public Class Form1
             If e.KeyCode = Keys.Escape Then
                 'si "echap" est pressÈ
                 Try
-                    reinitialise_variables()
                     If My.Forms.MDIParent1.type_d_operation = "draw_polygone" And HaveZeroPoint Then
                         ' Escape during a polygon drops the point and object added last. Any error
                         ' here, such as Remove on an empty collection, is ignored.
                         myfigure.points.Remove(myfigure.points.Count)
                         myfigure.objets.Remove(myfigure.objets.Count)
                     End If
+                    reinitialise_variables()
                 Catch
                 End Try
             Else
