@@ -114,7 +114,7 @@ Partial Class Pannel_Point
         Me.Controls.Add(Me.Point_1)
         Me.Controls.Add(Me.Aucun)
         Me.Cursor = System.Windows.Forms.Cursors.Help
-        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedSingle
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None
         Me.Name = "Pannel_Point"
         Me.Opacity = 0.5
         Me.ShowInTaskbar = False
