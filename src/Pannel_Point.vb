@@ -263,7 +263,7 @@ Public Class Pannel_Point
                     For j As Integer = 1 To f.myfigure.points.Count Step 1
                         If f.myfigure.points(j).order = A Then
                             f.myfigure.points(j).trace = True
-                            A = i
+                            A = j
                         End If
                     Next j
                 Else

@@ -295,6 +295,24 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
+    Public Sub Panneau_points_trace_le_point_choisi_et_ses_copies()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 200)
+            w.Clic(300, 200) : w.Clic(300, 350)
+            w.Clic(100, 100) : w.Clic(100, 350)
+            w.main.PointLibreToolStripMenuItem.PerformClick()
+            w.Clic(305, 200)
+            w.main.TraceToolStripMenuItem.PerformClick()
+            w.Clic(302, 200)
+            Assert.Equal(2, w.f.close_points.points(1).order)
+            Choisir(Of Pannel_Point)(w, "Point_1", "OnMouseDown")
+            Assert.True(Pt(w, 2).trace And Pt(w, 3).trace)
+            Assert.False(Pt(w, 5).trace Or Pt(w, 7).trace)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Panneau_objets_point_sur_le_choisi()
         Using w As New Fenetre
             w.main.CercleToolStripMenuItem.PerformClick()
