@@ -67,6 +67,7 @@ Partial Public Class Form1
                 b = myfigure.points(o.point_debut + 1).To_Point
                 g.DrawLine(crayon, Get_Bound1(a, b), Get_Bound2(a, b))
             Case "cercle", "cercle_3_points"
+                If myfigure.points(o.point_debut).infinite Then Exit Select
                 Dim carre As Rectangle = Get_Square_Circle(a, myfigure.points(o.point_debut + 1).To_Point)
                 If remplir And o.couleur_remplissage <> "" Then
                     g.FillEllipse(New SolidBrush(Get_Couleur(o.couleur_remplissage)), carre)
@@ -82,6 +83,7 @@ Partial Public Class Form1
                 Else
                     n = (o.point_fin - o.point_debut) \ 2
                 End If
+                If n < 2 Then Exit Select
                 ReDim sommets(n - 1)
                 For i = 0 To n - 1
                     If o.type = "triangle" Then

@@ -140,6 +140,13 @@ Public Class ConstructionTests
             Assert.Equal(200.0, Pt(w, 1).yy, 3)
             Assert.True(Sombre(w, 100, 200))
         End Using
+        Using w As New Fenetre
+            w.main.Cercle3PointsToolStripMenuItem.PerformClick()
+            w.Clic(100, 200) : w.Clic(200, 200) : w.Clic(300, 200)
+            Assert.Equal("cercle_3_points", Ob(w, 1).type)
+            Assert.True(Pt(w, 1).infinite)
+            Assert.False(Enumerable.Range(200, 50).Any(Function(x) Sombre(w, x, 10)))
+        End Using
     End Sub
 
     <Fact>
@@ -194,6 +201,11 @@ Public Class ConstructionTests
             w.main.PolygoneRegulierToolStripMenuItem.PerformClick()
             w.Clic(300, 300) : w.Clic(300, 200) : w.Clic(400, 300)
             Assert.Equal("polygone_r", Ob(w, 18).type)
+        End Using
+        Using w As New Fenetre
+            w.main.PolygoneRegulierToolStripMenuItem.PerformClick()
+            w.Clic(300, 300) : w.Clic(300, 300) : w.Clic(400, 300)
+            Assert.Equal("polygone_r", Ob(w, w.f.myfigure.objets.Count).type)
         End Using
     End Sub
 
