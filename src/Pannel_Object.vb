@@ -746,11 +746,11 @@ Public Class Pannel_Object
                     form_courante.point_courant_2.yy = (2 * form_courante.point_courant_2.yy + form_courante.point_courant.yy) / 3
                     form_courante.point_courant_2.order = form_courante.myfigure.objets.Count
                 End If
-                ' Or does not short-circuit in VB, so points_polygone.points(1) is read for every
-                ' operation, not only draw_polygone, and must exist whenever this line runs. A
+                ' OrElse reads points_polygone.points(1) for draw_polygone alone; the other
+                ' operations may leave it empty. A
                 ' polygon closes only when the clicked point equals its first vertex exactly in
                 ' both xx and yy. Any other click adds a vertex and keeps the shape open.
-                If MDIParent1.type_d_operation <> "draw_polygone" Or (form_courante.point_courant_2.xx = form_courante.points_polygone.points(1).xx And form_courante.point_courant_2.yy = form_courante.points_polygone.points(1).yy) Then
+                If MDIParent1.type_d_operation <> "draw_polygone" OrElse (form_courante.point_courant_2.xx = form_courante.points_polygone.points(1).xx And form_courante.point_courant_2.yy = form_courante.points_polygone.points(1).yy) Then
                     'le deuxieme test est fait que si c'est on travres de polygone . Si c'est le cas, alors si on REclique sur le premier point, on doit construire le polygone.
                     form_courante.Finalise_Object()
                     form_courante.HaveZeroPoint = False
@@ -838,7 +838,7 @@ Public Class Pannel_Object
                     form_courante.point_courant_2.yy = (2 * form_courante.point_courant_2.yy + form_courante.point_courant.yy) / 3
                     form_courante.point_courant_2.order = form_courante.myfigure.objets.Count
                 End If
-                ' As in the object branch, both sides of Or are evaluated, so
+                ' Both sides of Or are evaluated, so
                 ' points_polygone.points(1) is read whatever the operation. Exact coordinate
                 ' equality with the first vertex closes the polygon.
                 If MDIParent1.type_d_operation <> "draw_polygone" Or (form_courante.point_courant_2.xx = form_courante.points_polygone.points(1).xx And form_courante.point_courant_2.yy = form_courante.points_polygone.points(1).yy) Then

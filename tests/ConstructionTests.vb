@@ -339,6 +339,12 @@ Public Class ConstructionTests
             Dim p As Point_Figure = Pt(w, w.f.myfigure.points.Count)
             Assert.Equal("segment", p.o1.type)
             Assert.Equal(195.0, p.yy, 3)
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(500, 500) : w.Clic(180, 193)
+            Choisir(Of Pannel_Object)(w, "Label1", "OnMouseClick")
+            Dim s As Objet = Ob(w, w.f.myfigure.objets.Count)
+            Assert.Equal("segment", s.type)
+            Assert.Equal("cercle", Pt(w, s.point_debut + 1).o1.type)
         End Using
     End Sub
 
