@@ -5,6 +5,16 @@ Partial Public Class Form1
 #Region "Sélection et clignotement"
 
     ''' <summary>
+    ''' Under Mono a layout scrolls the active control into view, so the picture box, once it has
+    ''' the focus, would bring the view back to its corner; the view is kept where it is.
+    ''' </summary>
+    Protected Overrides Sub OnLayout(ByVal levent As LayoutEventArgs)
+        Dim position As Point = AutoScrollPosition
+        MyBase.OnLayout(levent)
+        AutoScrollPosition = New Point(-position.X, -position.Y)
+    End Sub
+
+    ''' <summary>
     ''' Adds o (an objet or a label) to the selection, without copying it, and starts the selection blink.
     ''' </summary>
     Public Sub Select_Object(ByVal o As Object)

@@ -266,7 +266,7 @@ Partial Public Class Form1
 
 
 
-    Public Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Public Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown, PictureBox1.KeyDown
         ' While Shift is held, Escape and Delete are not handled.
         If e.Shift = True Then
             keyshift = True

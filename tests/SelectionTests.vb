@@ -16,8 +16,12 @@ Public Class SelectionTests
         w.Evenement("OnMouseUp", x2, y2)
     End Sub
 
+    ''' <summary>
+    ''' The key goes where a user's would: to the control that has the focus, else to the window.
+    ''' </summary>
     Private Sub Touche(ByVal w As Fenetre, ByVal k As Keys)
-        w.f.Form1_KeyDown(w.f, New KeyEventArgs(k))
+        Dim cible As Control = If(w.f.ActiveControl, CType(w.f, Control))
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cible, New Object() {New KeyEventArgs(k)})
     End Sub
 
     Private Function Point(ByVal w As Fenetre, ByVal i As Integer) As Point_Figure
@@ -209,6 +213,24 @@ Public Class SelectionTests
             Touche(w, Keys.Delete)
             Assert.Equal(0, w.f.myfigure.objets.Count)
             Assert.Equal(0, w.f.myfigure.points.Count)
+        End Using
+    End Sub
+
+    ' After a measure the picture box has the focus: the keys still reach the figure window, and
+    ' the view stays where it was.
+    <Fact>
+    Public Sub Touches_et_vue_apres_une_mesure()
+        Using w As New Fenetre
+            Dim vue As Point = w.f.AutoScrollPosition
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(700, 900) : w.Clic(900, 950)
+            w.main.MesureDeDistanceToolStripMenuItem.PerformClick()
+            w.Clic(800, 925)
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(700, 1000) : w.Clic(900, 1050)
+            Assert.Equal(vue, w.f.AutoScrollPosition)
+            Touche(w, Keys.Delete)
+            Assert.Equal("mesure_de_distance", Objet(w, w.f.myfigure.objets.Count).type)
         End Using
     End Sub
 
