@@ -78,6 +78,8 @@ Partial Public Class MDIParent1
                 'lecture des objets
                 MyReader.TextFieldType = Microsoft.VisualBasic.FileIO.FieldType.Delimited
                 MyReader.SetDelimiters(" : ")
+                ' A label's text is written as it was typed: quotes in it are plain characters.
+                MyReader.HasFieldsEnclosedInQuotes = False
                 Dim currentRow As String()
                 Dim continuer As Boolean = True
                 Dim compteur As Integer = 0
@@ -376,7 +378,8 @@ Partial Public Class MDIParent1
                                     Case "type"
                                         type = current_field
                                     Case "text"
-                                        texte = current_field
+                                        ' The text may itself hold " : ", so it is the rest of the line.
+                                        texte = String.Join(" : ", currentRow, 1, currentRow.Length - 1)
                                     Case "number"
                                         number = current_field
                                     Case "visible"

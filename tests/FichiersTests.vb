@@ -44,7 +44,7 @@ Public Class FichiersTests
         w.Clic(400, 150)
         w.main.TexteToolStripMenuItem.PerformClick()
         w.Clic(300, 400)
-        Ecrire(w, "Bonjour")
+        Ecrire(w, """Oui"" : non")
         w.main.EtiquetteToolStripMenuItem.PerformClick()
         w.Clic(100, 100)
         Ecrire(w, "A")
@@ -109,7 +109,7 @@ Public Class FichiersTests
                 Assert.Equal(o.transform.objets.Count, r.transform.objets.Count)
             Next
             Assert.Equal(3, apres.etiquettes.Count)
-            Assert.Equal("Bonjour", apres.etiquettes(1).texte)
+            Assert.Equal("""Oui"" : non", apres.etiquettes(1).texte)
             Assert.Equal("A", apres.etiquettes(2).texte)
             Assert.Equal("etiquette", apres.etiquettes(2).type)
             Assert.Equal(avant.etiquettes(3).nombre, apres.etiquettes(3).nombre, 9)
