@@ -144,6 +144,9 @@ Partial Public Class Form1
         If HaveFirstPoint = True Then
             If MDIParent1.operation_cancelled = False Then
                 Finalise_Draw()
+                ' The entry is taken, so its box goes, as with Enter.
+                mySaisie.Dispose()
+                SaisieEtiquetteIsDisplayed = False
             Else
                 HaveFirstPoint = False
                 MDIParent1.operation_cancelled = False

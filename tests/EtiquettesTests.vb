@@ -94,6 +94,23 @@ Public Class EtiquettesTests
         End Using
     End Sub
 
+    ' A click elsewhere while the entry box is open takes the entry and closes the box, so no Enter
+    ' in it can add a second label.
+    <Fact>
+    Public Sub J44_clic_ailleurs_prend_la_saisie()
+        Using w As New Fenetre
+            w.main.TexteToolStripMenuItem.PerformClick()
+            w.Clic(200, 150)
+            Dim boite As Form = GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w.f)
+            Taper(w, "abc")
+            w.Clic(400, 300)
+            Assert.True(boite.IsDisposed)
+            Assert.False(w.f.SaisieEtiquetteIsDisplayed)
+            Assert.Equal(1, w.f.myfigure.etiquettes.Count)
+            Assert.Equal("abc", CType(w.f.myfigure.etiquettes(1), Etiquette).texte)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub J44_apres_une_invite_d_un_autre_outil()
         Using w As New Fenetre
