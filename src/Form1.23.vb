@@ -2,8 +2,6 @@ Imports System.Math
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region "Sélection et clignotement"
-
     ''' <summary>
     ''' Under Mono a layout scrolls the active control into view, so the picture box, once it has
     ''' the focus, would bring the view back to its corner; the view is kept where it is.
@@ -14,8 +12,11 @@ Partial Public Class Form1
         AutoScrollPosition = New Point(-position.X, -position.Y)
     End Sub
 
+#Region "Sélection et clignotement"
+
     ''' <summary>
-    ''' Adds o (an objet or a label) to the selection, without copying it, and starts the selection blink.
+    ''' Adds o (an objet or a label) to the selection, without copying it, and starts the
+    ''' selection blink.
     ''' </summary>
     Public Sub Select_Object(ByVal o As Object)
         objects_selected.Add_Objet(o)

@@ -330,7 +330,7 @@ Partial Public Class Figure
             If i <> n And m.type = o.type And m.point_fin - m.point_debut = o.point_fin - o.point_debut Then
                 meme = True
                 For k As Integer = 0 To o.point_fin - o.point_debut
-                    If meme And image_order(points(o.point_debut + k).order, param, s) <> points(m.point_debut + k).order Then meme = False
+                    If meme AndAlso image_order(points(o.point_debut + k).order, param, s) <> points(m.point_debut + k).order Then meme = False
                 Next
                 If meme Then Return False
             End If
