@@ -55,6 +55,7 @@ Partial Public Class Form1
           pt = myfigure.points.Item(l)
           With pt
             If .order > 0 Then
+              Dim ordre_pt As Integer = .order
               'check if this point is the starting point of another objet
               For m = 2 To myfigure.objets.Count
                 With CType(myfigure.objets.Item(m), Objet)
@@ -140,6 +141,10 @@ Partial Public Class Form1
                     End If
                   End If
                 End With
+              Next
+              ' A copy's own copies name its index l: they are chained to its order instead, before it goes.
+              For n = l + 1 To myfigure.points.Count
+                If myfigure.points.Item(n).order = l And ordre_pt <> l Then myfigure.points.Item(n).order = ordre_pt
               Next
             End If
           End With

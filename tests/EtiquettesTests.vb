@@ -300,6 +300,28 @@ Public Class EtiquettesTests
     End Sub
 
     <Fact>
+    Public Sub J9_nouvelle_unite_la_distance_mesuree_suit_encore_son_segment()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100)
+            w.Clic(300, 100)
+            w.main.FixerUnRepèreToolStripMenuItem.PerformClick()
+            w.Repondre(DialogResult.OK)
+            w.Clic(100, 100)
+            w.Clic(300, 100)
+            w.main.MesureDeDistanceToolStripMenuItem.PerformClick()
+            w.Clic(200, 101)
+            w.main.FixerUnRepèreToolStripMenuItem.PerformClick()
+            w.Repondre(DialogResult.OK)
+            w.Clic(100, 300)
+            w.Clic(200, 300)
+            Assert.Equal(2.0, w.f.myfigure.etiquettes(1).nombre)
+            Glisser(w, 300, 100, 400, 100)
+            Assert.Equal("3 UL", w.f.etiquettes(1).Controls(1).Text)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub J12_aire_d_un_cercle_dans_l_unite()
         Using w As New Fenetre
             w.main.CercleToolStripMenuItem.PerformClick()
