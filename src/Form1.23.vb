@@ -2,16 +2,6 @@ Imports System.Math
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    ''' <summary>
-    ''' Under Mono a layout scrolls the active control into view, so the picture box, once it has
-    ''' the focus, would bring the view back to its corner; the view is kept where it is.
-    ''' </summary>
-    Protected Overrides Sub OnLayout(ByVal levent As LayoutEventArgs)
-        Dim position As Point = AutoScrollPosition
-        MyBase.OnLayout(levent)
-        AutoScrollPosition = New Point(-position.X, -position.Y)
-    End Sub
-
 #Region "Sélection et clignotement"
 
     ''' <summary>
