@@ -97,10 +97,10 @@ Partial Public Class Form1
               Next
 
               ' Marks every point referring to pt and every point attached through o1 or o2 to the
-              ' selected object.
+              ' selected object when it is an objet: a selected point's order is a point index.
               For n = myfigure.points.Count To l Step -1
                 With CType(myfigure.points.Item(n), Point_Figure)
-                  If (.order = pt.order Or .o1.order = obj_sel.order) Or .o2.order = obj_sel.order Then
+                  If .order = pt.order Or (Not obj_sel.selected And (.o1.order = obj_sel.order Or .o2.order = obj_sel.order)) Then
                     Dim nb_cote As Integer
                     ' tous les points sont supprimés, y compris ceux lié à un cote
                     'suppress point (si point libre)
@@ -151,6 +151,18 @@ Partial Public Class Form1
         End If
       End With
       objects_selected.objets.Remove(objects_selected.objets.Count)
+    Next
+    'points carried by an objet marked above go with it, and so do the copies of a point gone
+    For n = 1 To myfigure.points.Count
+      With CType(myfigure.points.Item(n), Point_Figure)
+        k = .o1.order : k1 = .o2.order
+        If k > 0 And k <= myfigure.objets.Count Then k = myfigure.objets.Item(k).order
+        If k1 > 0 And k1 <= myfigure.objets.Count Then k1 = myfigure.objets.Item(k1).order
+        If .order > 0 AndAlso (myfigure.points.Item(.order).order = -2 Or k = -2 Or k1 = -2) Then
+          delete_label_etiquette(n)
+          myfigure.points.Item(n).order = -2
+        End If
+      End With
     Next
     'suppress invisible label_aire_distance
     For k = 1 To myfigure.objets.Count

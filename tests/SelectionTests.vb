@@ -168,6 +168,26 @@ Public Class SelectionTests
         End Using
     End Sub
 
+    ' J34: a point on a segment goes with the end of that segment that is deleted, even when the
+    ' end's index is not the segment's; deleting the end of another segment leaves it.
+    <Fact>
+    Public Sub Supprimer_porte_le_point_sur_objet()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 100)
+            w.Clic(100, 300) : w.Clic(400, 300)
+            w.main.PointSurObjetToolStripMenuItem.PerformClick()
+            w.Clic(250, 300)
+            w.main.SupprimerToolStripMenuItem.PerformClick()
+            w.Clic(300, 100)
+            Assert.Equal(4, w.f.myfigure.points.Count)
+            Assert.Equal(250.0, Point(w, 4).xx)
+            w.Clic(100, 300)
+            Assert.Equal(2, w.f.myfigure.points.Count)
+            Assert.Equal(400.0, Point(w, 2).xx)
+        End Using
+    End Sub
+
     ' J63: Escape, opening a menu and leaving the window each drop the first click of a segment.
     <Fact>
     Public Sub Annuler_la_construction()
