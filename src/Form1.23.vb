@@ -2,6 +2,23 @@ Imports System.Math
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Under Mono every layout scrolls the active control into view, where Windows Forms does so
+    ''' only when the focus moves. The picture box, focused after each label, is larger than the
+    ''' window, so the view would jump to its corner at each prompt: during a layout it is not
+    ''' taken for the active control.
+    ''' </summary>
+    Protected Overrides Sub OnLayout(ByVal levent As LayoutEventArgs)
+        Dim actif As System.Reflection.FieldInfo = GetType(ContainerControl).GetField("active_control", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
+        If actif Is Nothing OrElse actif.GetValue(Me) IsNot PictureBox1 Then
+            MyBase.OnLayout(levent)
+        Else
+            actif.SetValue(Me, Nothing)
+            MyBase.OnLayout(levent)
+            actif.SetValue(Me, PictureBox1)
+        End If
+    End Sub
+
 #Region "Sélection et clignotement"
 
     ''' <summary>

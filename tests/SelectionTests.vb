@@ -236,16 +236,19 @@ Public Class SelectionTests
         End Using
     End Sub
 
-    ' After a measure the picture box has the focus: the keys still reach the figure window.
+    ' After a measure the picture box has the focus: the keys still reach the figure window, and
+    ' the view stays where it was.
     <Fact>
-    Public Sub Touches_apres_une_mesure()
+    Public Sub Touches_et_vue_apres_une_mesure()
         Using w As New Fenetre
+            Dim vue As Point = w.f.AutoScrollPosition
             w.main.SegmentToolStripMenuItem.PerformClick()
             w.Clic(700, 900) : w.Clic(900, 950)
             w.main.MesureDeDistanceToolStripMenuItem.PerformClick()
             w.Clic(800, 925)
             w.main.SegmentToolStripMenuItem.PerformClick()
             w.Clic(700, 1000) : w.Clic(900, 1050)
+            Assert.Equal(vue, w.f.AutoScrollPosition)
             Touche(w, Keys.Delete)
             Assert.Equal("mesure_de_distance", Objet(w, w.f.myfigure.objets.Count).type)
         End Using
