@@ -55,13 +55,13 @@ Partial Public Class Figure
                     Add_Objet("cote", point_t_1, point_t_2)
                     Add_Objet("cote", point_t_3, point_t_2)
                     ' After the second side the points end t1, t2, t3, t2. The repeated t2 takes
-                    ' the first t2's order so both count as one vertex.
-                    Me.points.Item(Me.points.Count).order = Me.points.Item(Me.points.Count - 2).order
+                    ' the first t2's index as its order, the next link of that vertex's chain.
+                    Me.points.Item(Me.points.Count).order = Me.points.Count - 2
                     Add_Objet("cote", point_t_3, point_t_1)
                     ' After the third side the last six points are t1, t2, t3, t2, t3, t1 (Count -
-                    ' 5 to Count). The repeated t3 and t1 take the orders of their first copies.
-                    Me.points.Item(Me.points.Count - 1).order = Me.points.Item(Me.points.Count - 3).order
-                    Me.points.Item(Me.points.Count).order = Me.points.Item(Me.points.Count - 5).order
+                    ' 5 to Count). The repeated t3 and t1 take the indices of their first copies.
+                    Me.points.Item(Me.points.Count - 1).order = Me.points.Count - 3
+                    Me.points.Item(Me.points.Count).order = Me.points.Count - 5
                     objet_t = New Objet()
                     objet_t.type = s
                     objet_t.visible = True

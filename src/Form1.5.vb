@@ -56,6 +56,8 @@ Partial Public Class Form1
             Case "A cette intersection ?" : WhatMessage = "ThisIntersection"
             Case "A l'intersection de ?" : WhatMessage = "WhatIntersection"
         End Select
+        ' A shape with no wording for this tool and step offers nothing to pick.
+        If text = "" Then WhatMessage = ""
         ' Subtracting position_form1 turns p into form coordinates, and the gaps plus 12 and 11
         ' pixels keep the label beside the pointer. For example, p at (300, 200), zero gaps and
         ' position_form1 at (100, 50) give (212, 161).

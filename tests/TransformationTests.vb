@@ -228,4 +228,26 @@ Public Class TransformationTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Symetrie_centrale_d_un_triangle_survole_puis_deplace()
+        ' Still over the picked side, which has no wording as a centre: no prompt, so nothing is
+        ' picked there and the free click that follows is the centre.
+        Using w As New Fenetre
+            w.main.TriangleToolStripMenuItem1.PerformClick()
+            w.Clic(100, 100)
+            w.Clic(200, 100)
+            w.Clic(150, 50)
+            Outil(w, w.main.SymétrieCentraleToolStripMenuItem)
+            w.Clic(150, 100)
+            w.Evenement("OnMouseMove", 150, 101)
+            w.Clic(300, 200)
+            Assert.Equal("triangle", w.f.myfigure.objets(w.f.myfigure.objets.Count).type)
+            Assert.Equal("500,300 400,300 450,350", Coords(w))
+            ' The image's sides repeat its vertices; the last copy of the first one follows too.
+            Glisser(w, 100, 100, 100, 120)
+            Dim q As Point_Figure = w.f.myfigure.points(w.f.myfigure.points.Count)
+            Assert.Equal("500,280 500,280", Coords(w).Split(" "c)(0) & " " & Math.Round(q.xx) & "," & Math.Round(q.yy))
+        End Using
+    End Sub
+
 End Class
