@@ -262,6 +262,8 @@ Partial Public Class Form1
                                 ' and homotheties below, so whatever depends on this order is
                                 ' refreshed after the value changes.
                                 modify_param_transform(ord_etiquette)
+                                ' The moved images are drawn again in full, as after a transformation.
+                                ok = True
 
                             Case "draw_texte", "draw_etiquette"
 

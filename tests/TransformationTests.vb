@@ -202,6 +202,8 @@ Public Class TransformationTests
             Assert.Equal("110,500 100,400", Coords(w))
             Modifier(w, 1, "180")
             Assert.Equal("500,490 400,500", Coords(w))
+            ' The image at 90 degrees is gone from the picture.
+            Assert.True(w.Pixel(105, 450).GetBrightness() > 0.5)
         End Using
     End Sub
 
