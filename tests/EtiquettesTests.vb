@@ -147,7 +147,7 @@ Public Class EtiquettesTests
             Assert.Equal("A", e.texte)
             Assert.Equal(p.order, e.ordre_attache)
             Assert.Equal(New Point(300, 200), w.f.etiquettes(1).Location)
-            Glisser(w, 300, 200, 350, 250)
+            w.Glisser(300, 200, 350, 250)
             Assert.Equal(New Point(350, 250), w.f.etiquettes(1).Location)
         End Using
     End Sub
@@ -206,7 +206,7 @@ Public Class EtiquettesTests
             Dim e As Etiquette = w.f.myfigure.etiquettes(1)
             Assert.Equal("angle", e.type)
             Assert.Equal(90.0, e.nombre, 6)
-            Glisser(w, 100, 250, 250, 250)
+            w.Glisser(100, 250, 250, 250)
             Assert.Equal(45.0, e.nombre, 6)
         End Using
     End Sub
@@ -230,16 +230,6 @@ Public Class EtiquettesTests
         End Using
     End Sub
 
-    ''' <summary>
-    ''' In Sélectionner mode, clicks the point at (x, y) to select it, then drags it to (x2, y2).
-    ''' </summary>
-    Private Shared Sub Glisser(ByVal w As Fenetre, ByVal x As Integer, ByVal y As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
-        w.main.SélectionnerToolStripMenuItem.PerformClick()
-        w.Clic(x, y)
-        w.Evenement("OnMouseDown", x, y)
-        w.Evenement("OnMouseMove", x2, y2)
-        w.Evenement("OnMouseUp", x2, y2)
-    End Sub
 
     <Fact>
     Public Sub J47_J48_modifier_puis_vider_un_nombre()
@@ -279,7 +269,7 @@ Public Class EtiquettesTests
             w.Clic(200, 101)
             Assert.Contains("Cette mesure de distance est déjà présente sur la figure", w.messages)
             Assert.Equal(1, w.f.myfigure.etiquettes.Count)
-            Glisser(w, 300, 100, 400, 100)
+            w.Glisser(300, 100, 400, 100)
             Assert.Equal(300.0, e.nombre)
             Assert.Equal("300 UL", w.f.etiquettes(1).Controls(1).Text)
         End Using
@@ -316,7 +306,7 @@ Public Class EtiquettesTests
             w.Clic(100, 300)
             w.Clic(200, 300)
             Assert.Equal(2.0, w.f.myfigure.etiquettes(1).nombre)
-            Glisser(w, 300, 100, 400, 100)
+            w.Glisser(300, 100, 400, 100)
             Assert.Equal("3 UL", w.f.etiquettes(1).Controls(1).Text)
         End Using
     End Sub

@@ -38,6 +38,19 @@ Public Class Fenetre
     End Sub
 
     ''' <summary>
+    ''' Sélectionner, a click on the point at (x, y), then a drag of it to (x2, y2).
+    ''' </summary>
+    Public Sub Glisser(ByVal x As Integer, ByVal y As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
+        main.construction.PerformClick()
+        main.SélectionnerToolStripMenuItem.PerformClick()
+        Clic(x, y)
+        Evenement("OnMouseDown", x, y)
+        Evenement("OnMouseMove", (x + x2) \ 2, (y + y2) \ 2)
+        Evenement("OnMouseMove", x2, y2)
+        Evenement("OnMouseUp", x2, y2)
+    End Sub
+
+    ''' <summary>
     ''' The colour of the figure's lasting image at (x, y).
     ''' </summary>
     Public Function Pixel(ByVal x As Integer, ByVal y As Integer) As Color

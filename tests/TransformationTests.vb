@@ -60,18 +60,6 @@ Public Class TransformationTests
         Saisir(w, texte)
     End Sub
 
-    ''' <summary>
-    ''' Sélectionner, a click on the point at (x, y), then a drag of it to (x2, y2).
-    ''' </summary>
-    Private Shared Sub Glisser(ByVal w As Fenetre, ByVal x As Integer, ByVal y As Integer, ByVal x2 As Integer, ByVal y2 As Integer)
-        w.main.construction.PerformClick()
-        w.main.SélectionnerToolStripMenuItem.PerformClick()
-        w.Clic(x, y)
-        w.Evenement("OnMouseDown", x, y)
-        w.Evenement("OnMouseMove", (x + x2) \ 2, (y + y2) \ 2)
-        w.Evenement("OnMouseMove", x2, y2)
-        w.Evenement("OnMouseUp", x2, y2)
-    End Sub
 
     ''' <summary>
     ''' The rounded coordinates of objet n's points (the last objet when n is 0), "x,y x,y ...".
@@ -101,7 +89,7 @@ Public Class TransformationTests
             w.Clic(300, 200)
             Assert.Equal("500,300 400,300", Coords(w))
             Assert.True(w.Pixel(450, 300).GetBrightness() < 0.5)
-            Glisser(w, 200, 100, 200, 120)
+            w.Glisser(200, 100, 200, 120)
             Assert.Equal("500,300 400,280", Coords(w))
         End Using
     End Sub
@@ -152,7 +140,7 @@ Public Class TransformationTests
             w.Clic(150, 100)
             w.Clic(300, 250)
             Assert.Equal(n, fig.objets.Count)
-            Glisser(w, 100, 100, 100, 120)
+            w.Glisser(100, 100, 100, 120)
             Assert.Equal("500,120 400,100 450,50", Coords(w, n))
         End Using
     End Sub
@@ -182,7 +170,7 @@ Public Class TransformationTests
             w.Clic(300, 250)
             w.Clic(425, 300)
             Assert.Equal("350,250", Coords(w))
-            Glisser(w, 450, 300, 450, 320)
+            w.Glisser(450, 300, 450, 320)
             Assert.Equal("350,270", Coords(w))
             Assert.Equal("150,120", Coords(w, n).Split(" "c)(0))
         End Using
@@ -198,7 +186,7 @@ Public Class TransformationTests
             w.Clic(300, 300)
             Parametre(w, 1)
             Assert.Equal("100,500 100,400", Coords(w))
-            Glisser(w, 100, 100, 100, 110)
+            w.Glisser(100, 100, 100, 110)
             Assert.Equal("110,500 100,400", Coords(w))
             Modifier(w, 1, "180")
             Assert.Equal("500,490 400,500", Coords(w))
@@ -246,7 +234,7 @@ Public Class TransformationTests
             Assert.Equal("triangle", w.f.myfigure.objets(w.f.myfigure.objets.Count).type)
             Assert.Equal("500,300 400,300 450,350", Coords(w))
             ' The image's sides repeat its vertices; the last copy of the first one follows too.
-            Glisser(w, 100, 100, 100, 120)
+            w.Glisser(100, 100, 100, 120)
             Dim q As Point_Figure = w.f.myfigure.points(w.f.myfigure.points.Count)
             Assert.Equal("500,280 500,280", Coords(w).Split(" "c)(0) & " " & Math.Round(q.xx) & "," & Math.Round(q.yy))
         End Using
