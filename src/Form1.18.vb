@@ -56,6 +56,9 @@ Partial Public Class Form1
             Select Case MDIParent1.type_d_operation
                 Case "selectionner"
                     Select_Object(myobject)
+                Case "supprimer"
+                    Select_Object(myobject)
+                    delete_objects()
                 Case "trace"
 
                     If trouve_conjugate = False Then

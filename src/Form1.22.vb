@@ -32,8 +32,7 @@ Partial Public Class Form1
                 ' Refresh clears the picture first, so the redraw paints over a clean surface.
                 Redraw_Figure(True, "", False) 'redraw uniquement les objets parents
             Else
-                Select_Object(New Objet(courant_point))
-                delete_objects()
+                Selectionner_Appliquer() ' takes the point's own construction objet, as Sélectionner does
             End If
 
         ElseIf WhatMessage = "WhatPoint" Then

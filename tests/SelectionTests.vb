@@ -207,6 +207,28 @@ Public Class SelectionTests
         End Using
     End Sub
 
+    ' J34: Supprimer on a midpoint takes its construction as Sélectionner + Delete does: Milieu
+    ' builds it again and undo takes it off.
+    <Fact>
+    Public Sub Supprimer_un_milieu_puis_le_refaire()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 100)
+            w.main.MilieuToolStripMenuItem.PerformClick()
+            w.Clic(150, 100)
+            w.main.SupprimerToolStripMenuItem.PerformClick()
+            w.Clic(200, 100)
+            Assert.Equal(1, w.f.myfigure.objets.Count)
+            Assert.Equal(2, w.f.myfigure.points.Count)
+            w.main.MilieuToolStripMenuItem.PerformClick()
+            w.Clic(150, 100)
+            Assert.Equal(5, w.f.myfigure.points.Count)
+            Touche(w, Keys.Delete)
+            Assert.Equal(1, w.f.myfigure.objets.Count)
+            Assert.Equal(2, w.f.myfigure.points.Count)
+        End Using
+    End Sub
+
     ' J64: Delete and Backspace undo the last construction, one at a time, but not while a
     ' construction is under way.
     <Fact>
