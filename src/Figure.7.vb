@@ -514,17 +514,17 @@ Partial Public Class Figure
                     ' 1 + 3 + 2 - 1 = 5.
                     Me.objets(Me.objets.Count).ordre_parent = Me.objets.Count + n + 2 - i
                     If i > 1 Then
-                        ' The first point of this side takes the order of the previous side's last
-                        ' point, so the shared vertex counts once.
-                        Me.points.Item(Me.points.Count - 1).order = Me.points.Item(Me.points.Count - 2).order
+                        ' The first point of this side takes the previous side's last point's index
+                        ' as its order, the next link of that vertex's chain.
+                        Me.points.Item(Me.points.Count - 1).order = Me.points.Count - 2
                     End If
 
                 Next i
 
-                ' This closes the polygon: the last point takes the order of the first side point,
+                ' This closes the polygon: the last point takes the index of the first side point,
                 ' Count - 2n + 1. For n = 3 the six side points span Count - 5 to Count. It must
                 ' run before p0 is added, since it indexes the side points from the end.
-                Me.points.Item(Me.points.Count).order = Me.points.Item(Me.points.Count - 2 * n + 1).order
+                Me.points.Item(Me.points.Count).order = Me.points.Count - 2 * n + 1
 
                 Me.Add_Objet(p0)
                 Me.objets(Me.objets.Count).type_parent = "polygone_r"
@@ -556,16 +556,16 @@ Partial Public Class Figure
                     ' the sides are 1 to 3 and the polygon is 4; side 1 gives 1 + 3 - 1 + 1 = 4.
                     Me.objets(Me.objets.Count).ordre_parent = Me.objets.Count + n - i + 1
                     If i > 1 Then
-                        ' The first point of this side takes the order of the previous side's last
-                        ' point, so the shared vertex counts once.
-                        Me.points.Item(Me.points.Count - 1).order = Me.points.Item(Me.points.Count - 2).order
+                        ' The first point of this side takes the previous side's last point's index
+                        ' as its order, the next link of that vertex's chain.
+                        Me.points.Item(Me.points.Count - 1).order = Me.points.Count - 2
                     End If
 
 
                 Next i
 
-                ' This closes the polygon: the last point takes the order of the first side point.
-                Me.points.Item(Me.points.Count).order = Me.points.Item(Me.points.Count - 2 * n + 1).order
+                ' This closes the polygon: the last point takes the index of the first side point.
+                Me.points.Item(Me.points.Count).order = Me.points.Count - 2 * n + 1
 
 
                 Dim objet_pol As New Objet()

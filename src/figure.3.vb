@@ -330,7 +330,7 @@ Partial Public Class Figure
             If i <> n And m.type = o.type And m.point_fin - m.point_debut = o.point_fin - o.point_debut Then
                 meme = True
                 For k As Integer = 0 To o.point_fin - o.point_debut
-                    If meme AndAlso image_order(points(o.point_debut + k).order, param, s) <> points(m.point_debut + k).order Then meme = False
+                    If meme AndAlso image_order(racine(o.point_debut + k), param, s) <> racine(m.point_debut + k) Then meme = False
                 Next
                 If meme Then Return False
             End If
@@ -347,12 +347,23 @@ Partial Public Class Figure
         For i As Integer = 1 To objets.Count
             t = objets(i)
             If t.type = "point" And t.transform.objets.Count >= 2 Then
-                If t.transform.objets(1).type = s And t.transform.objets(1).order = param And t.transform.objets(2).order = source Then
-                    Return points(t.point_debut).order
+                If t.transform.objets(1).type = s And t.transform.objets(1).order = param And racine(t.transform.objets(2).order) = source Then
+                    Return racine(t.point_debut)
                 End If
             End If
         Next
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' The first point of the chain of copies that point i belongs to: each copy's order is the
+    ''' index of the link before it, and the first point's order is its own index.
+    ''' </summary>
+    Private Function racine(ByVal i As Integer) As Integer
+        While points(i).order < i
+            i = points(i).order
+        End While
+        Return i
     End Function
 
 End Class

@@ -172,7 +172,7 @@ Public Class TransformationTests
             Assert.Equal("350,250", Coords(w))
             w.Glisser(450, 300, 450, 320)
             Assert.Equal("350,270", Coords(w))
-            Assert.Equal("150,120", Coords(w, n).Split(" "c)(0))
+            Assert.Equal("150,120 250,120 250,120 250,200 250,200 150,200 150,200 150,120", Coords(w, n))
         End Using
     End Sub
 
