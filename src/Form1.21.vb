@@ -680,7 +680,7 @@ Partial Public Class Form1
 
         'voir si l'objet ne porte pas déjà son aire
         For i = 1 To myfigure.etiquettes.Count
-            If myfigure.etiquettes(i).ordre_attache = ooi.order Then
+            If myfigure.etiquettes(i).ordre_attache = ooi.order And myfigure.etiquettes(i).type = "aire" Then
                 MsgBox("La mesure d'aire de cet objet est déjà présente sur la figure")
                 Exit Sub
             End If

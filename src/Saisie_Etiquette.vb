@@ -66,7 +66,8 @@ Public Class Saisie_Etiquette
                     ' Any other key, except Left and Right, is undone by restoring the last
                     ' accepted entry. Only the keypad decimal key counts as a point, so the
                     ' main-keyboard period is undone here too.
-                    TextBox1.Text = s
+                    TextBox1.Text = ""
+                    TextBox1.AppendText(s)
                 ElseIf e.KeyCode = System.Windows.Forms.Keys.Subtract Then
                     ' The typed minus is already in the text, so the sign is rebuilt: "12-"
                     ' becomes "-12", and "-12-" becomes "12" when the entry was already negative.

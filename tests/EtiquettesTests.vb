@@ -128,11 +128,12 @@ Public Class EtiquettesTests
     <Fact>
     Public Sub J45_nombre_signe_point_et_touches_refusees()
         Using w As New Fenetre
-            ' The minus toggles the sign wherever typed; a second point and a letter are undone.
-            Dim e As Etiquette = Poser(w, w.main.NombreToolStripMenuItem, 200, 150, "12-.5.x")
+            ' The minus toggles the sign wherever typed; a second point and a letter are undone,
+            ' and the next digit goes at the end.
+            Dim e As Etiquette = Poser(w, w.main.NombreToolStripMenuItem, 200, 150, "12-.5.x3")
             Assert.Equal("nombre", e.type)
-            Assert.Equal(-12.5, e.nombre)
-            Assert.Equal("-12.5", w.f.etiquettes(1).Controls(1).Text)
+            Assert.Equal(-12.53, e.nombre)
+            Assert.Equal("-12.53", w.f.etiquettes(1).Controls(1).Text)
         End Using
     End Sub
 
@@ -317,9 +318,12 @@ Public Class EtiquettesTests
             w.main.CercleToolStripMenuItem.PerformClick()
             w.Clic(300, 200)
             w.Clic(350, 200)
+            ' The centre's name label is attached to point 1, not to the circle, objet 1.
+            Poser(w, w.main.EtiquetteToolStripMenuItem, 302, 201, "O")
             w.main.MesureDAireToolStripMenuItem.PerformClick()
+            w.Repondre(DialogResult.OK)
             w.Clic(300, 250)
-            Dim e As Etiquette = w.f.myfigure.etiquettes(1)
+            Dim e As Etiquette = w.f.myfigure.etiquettes(2)
             Assert.Equal(Math.PI * 2500, e.nombre, 3)
             w.main.FixerUnRepèreToolStripMenuItem.PerformClick()
             w.Repondre(DialogResult.OK)
