@@ -486,7 +486,7 @@ Public Class Pannel_Point
             Case "supprimer"
                 Dim point_a_supprimer As New Point_Figure
                 point_a_supprimer = f.close_points.points(i)
-                f.Select_Object(New Objet(point_a_supprimer))
+                f.Select_Object(objet_du_point_fin) ' the point's own construction objet, as Sélectionner + Delete takes it
                 f.delete_objects()
 
             Case "cacher_montrer"

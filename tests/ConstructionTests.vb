@@ -306,6 +306,26 @@ Public Class ConstructionTests
         End Using
     End Sub
 
+    ' Supprimer on a midpoint picked in the panel takes its construction, so Milieu builds it again.
+    <Fact>
+    Public Sub Panneau_points_supprimer_un_milieu()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 100)
+            w.main.MilieuToolStripMenuItem.PerformClick()
+            w.Clic(150, 100)
+            w.main.PointLibreToolStripMenuItem.PerformClick()
+            w.Clic(204, 100)
+            w.main.SupprimerToolStripMenuItem.PerformClick()
+            w.Clic(202, 100)
+            Choisir(Of Pannel_Point)(w, "Point_1", "OnMouseDown")
+            Assert.Equal(3, w.f.myfigure.points.Count)
+            w.main.MilieuToolStripMenuItem.PerformClick()
+            w.Clic(150, 100)
+            Assert.Equal("milieu", Ob(w, w.f.myfigure.objets.Count).type)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Panneau_points_trace_le_point_choisi_et_ses_copies()
         Using w As New Fenetre
