@@ -271,6 +271,15 @@ Partial Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' Under Mono a wheel scroll moves the picture box before AutoScrollPosition follows, so
+    ''' PictureBox1_LocationChanged saves the position from before the turn: it is saved again here,
+    ''' once the wheel has scrolled.
+    ''' </summary>
+    Private Sub Form1_MouseWheel(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseWheel
+        get_position_form1()
+    End Sub
+
     Private Sub Label_etiquette_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles Label_etiquette.GotFocus
 
         Exit Sub

@@ -19,7 +19,6 @@ Partial Public Class Form1
 
     Public Sub Show_Pannel_Point(ByVal p As Point_Figure)
         mypannelpoint = New Pannel_Point()
-        mypannelpoint.Owner = Me
         ' TopLevel must be False before Parent is set, because a top-level form cannot be added as
         ' a child control.
         mypannelpoint.TopLevel = False
@@ -52,7 +51,6 @@ Partial Public Class Form1
     Public Sub Show_Saisie_Etiquette(ByVal p As Point_Figure, Optional ByVal s As String = "")
         SaisieEtiquetteIsDisplayed = True
         mySaisie = New Saisie_Etiquette()
-        mySaisie.Owner = Me
         mySaisie.TopLevel = False
         mySaisie.Parent = Me
         mySaisie.BringToFront()

@@ -9,7 +9,6 @@ Partial Public Class Form1
 	''' </summary>
 	Public Sub Show_Pannel_Object(ByVal p As Point_Figure)
 		mypannelobject = New Pannel_Object
-		mypannelobject.Owner = Me
 		' TopLevel must be False before Parent is set, because WinForms refuses to parent a
 		' top-level form.
 		mypannelobject.TopLevel = False 'make it a child of this form

@@ -327,6 +327,30 @@ Public Class ConstructionTests
     End Sub
 
     <Fact>
+    Public Sub Panneau_points_choix_puis_autre_figure_et_retour()
+        Using w As New Fenetre
+            w.main.PointLibreToolStripMenuItem.PerformClick()
+            w.Clic(400, 400) : w.Clic(408, 400)
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(404, 400)
+            Choisir(Of Pannel_Point)(w, "Point_2", "OnMouseDown")
+            w.Clic(600, 550)
+            ' A panel still listed in the figure after its pick makes Mono loop for ever when the
+            ' figure is activated again.
+            Assert.Empty(w.f.Controls.OfType(Of Pannel_Point)())
+            w.main.NewToolStripMenuItem.PerformClick()
+            w.main.WindowsMenu.ShowDropDown()
+            Application.DoEvents()
+            For Each item As ToolStripItem In w.main.WindowsMenu.DropDownItems
+                If item.Text.EndsWith("Figure 1") Then item.PerformClick()
+            Next
+            w.main.WindowsMenu.HideDropDown()
+            Assert.Same(w.f, w.main.ActiveMdiChild)
+            Assert.Equal("segment", Ob(w, 3).type)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Panneau_points_trace_le_point_choisi_et_ses_copies()
         Using w As New Fenetre
             w.main.SegmentToolStripMenuItem.PerformClick()

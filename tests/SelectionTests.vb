@@ -350,4 +350,18 @@ Public Class SelectionTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Molette_puis_selectionner_garde_la_vue()
+        Using w As New Fenetre
+            Dim molette As MethodInfo = GetType(Control).GetMethod("OnMouseWheel", BindingFlags.NonPublic Or BindingFlags.Instance)
+            For Each cran As Integer In {-120, -120, -120, 120, 120}
+                molette.Invoke(w.f, New Object() {New MouseEventArgs(MouseButtons.None, 0, 0, 0, cran)})
+            Next
+            Dim vue As Integer = w.f.VerticalScroll.Value
+            w.main.construction.PerformClick()
+            w.main.SélectionnerToolStripMenuItem.PerformClick()
+            Assert.Equal(vue, w.f.VerticalScroll.Value)
+        End Using
+    End Sub
+
 End Class
