@@ -484,8 +484,6 @@ Public Class Pannel_Point
                 f.Select_Object(New Objet(point_a_selectionner))
 
             Case "supprimer"
-                Dim point_a_supprimer As New Point_Figure
-                point_a_supprimer = f.close_points.points(i)
                 f.Select_Object(objet_du_point_fin) ' the point's own construction objet, as Sélectionner + Delete takes it
                 f.delete_objects()
 

@@ -339,8 +339,8 @@ Partial Public Class Figure
     End Function
 
     ''' <summary>
-    ''' The order of the recorded image of point source by transformation s of parameter param, 0
-    ''' when there is none.
+    ''' The first point of the chain holding the recorded image, by transformation s of parameter
+    ''' param, of the chain whose first point is source; 0 when there is none.
     ''' </summary>
     Private Function image_order(ByVal source As Integer, ByVal param As Integer, ByVal s As String) As Integer
         Dim t As Objet
