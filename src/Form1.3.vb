@@ -124,6 +124,14 @@ Partial Public Class Form1
     Private Sub PictureBox1_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseDown
         Dim m As Integer, k As Integer, lk As Integer
 
+        ' Once a message box has closed, nothing in the figure holds the focus, and the keys are
+        ' lost until the picture box takes it back.
+        If Not ContainsFocus Then
+            get_position_form1()
+            PictureBox1.Focus()
+            put_position_form1()
+        End If
+
         ' The tool strings must match MDIParent1's exactly. An unlisted tool makes a press do
         ' nothing.
         Select Case MDIParent1.type_d_operation

@@ -1077,12 +1077,13 @@ Public Class Pannel_Object
     ''' <summary>
     ''' Disposing removes the popup from its parent, so the active MDI child stands in for Parent.
     ''' If there is no child, or it is not a Form1, the cast or the call fails and the exception is
-    ''' swallowed.
+    ''' swallowed. Its picture box gets back the focus the panel took, so that the keys reach it.
     ''' </summary>
     Private Sub Pannel_Object_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Dim form_courante As New Form1
         Try
             form_courante = CType(MDIParent1.ActiveMdiChild, Form1) ' on prend la form active et non la form qui contient le pannel
+            form_courante.PictureBox1.Focus()
             form_courante.put_position_form1()
         Catch ex As Exception
         End Try

@@ -655,13 +655,15 @@ Public Class Pannel_Point
 #End Region
 
     ''' <summary>
-    ''' Repositions the active MDI child once the panel is gone. Any exception, such as no active
-    ''' child or one that is not a Form1, is swallowed.
+    ''' Repositions the active MDI child once the panel is gone and gives its picture box the focus
+    ''' the panel took, so that the keys reach the figure. Any exception, such as no active child or
+    ''' one that is not a Form1, is swallowed.
     ''' </summary>
     Private Sub Pannel_Point_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
         Dim f As New Form1
         Try
             f = CType(MDIParent1.ActiveMdiChild, Form1)
+            f.PictureBox1.Focus()
             f.put_position_form1()
         Catch x As Exception
         End Try

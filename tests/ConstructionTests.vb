@@ -334,6 +334,8 @@ Public Class ConstructionTests
             w.main.SegmentToolStripMenuItem.PerformClick()
             w.Clic(404, 400)
             Choisir(Of Pannel_Point)(w, "Point_2", "OnMouseDown")
+            ' The keys (Delete, Escape) reach the figure only while its picture box holds the focus.
+            Assert.True(w.f.PictureBox1.Focused)
             w.Clic(600, 550)
             ' A panel still listed in the figure after its pick makes Mono loop for ever when the
             ' figure is activated again.
@@ -380,6 +382,7 @@ Public Class ConstructionTests
             Dim pan As Pannel_Object = w.f.Controls.OfType(Of Pannel_Object)().First()
             Assert.True(pan.ClientSize.Height >= pan.Controls("Label2").Bottom)
             Choisir(Of Pannel_Object)(w, "Label2", "OnMouseClick")
+            Assert.True(w.f.PictureBox1.Focused)
             Dim p As Point_Figure = Pt(w, w.f.myfigure.points.Count)
             Assert.Equal("segment", p.o1.type)
             Assert.Equal(195.0, p.yy, 3)

@@ -228,6 +228,9 @@ Public Class EtiquettesTests
             w.Clic(100, 150)
             Assert.Contains("La mesure d'aire de cet objet est déjà présente sur la figure", w.messages)
             Assert.Equal(1, w.f.myfigure.etiquettes.Count)
+            ' After the message, the next click gives the keys back to the figure.
+            w.Clic(400, 400)
+            Assert.True(w.f.PictureBox1.Focused)
         End Using
     End Sub
 
