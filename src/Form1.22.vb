@@ -265,6 +265,10 @@ Partial Public Class Form1
         ElseIf form1_is_moving = 1 Then
             form1_is_moving = 0
             Exit Sub
+        ElseIf form1_is_loading = 1 Then
+            ' Before its first paint a new figure's scroll bars read 0: that is not saved, Form1_Paint
+            ' sets the position with them.
+            Exit Sub
         End If
         'sinon on est en train de faire un ctrl-q ou on est en train de selectionner une case a la souris ou on a fait un scroll ou un multiscroll ou qq chose du style
         get_position_form1()

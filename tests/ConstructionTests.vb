@@ -341,12 +341,7 @@ Public Class ConstructionTests
             ' figure is activated again.
             Assert.Empty(w.f.Controls.OfType(Of Pannel_Point)())
             w.main.NewToolStripMenuItem.PerformClick()
-            w.main.WindowsMenu.ShowDropDown()
-            Application.DoEvents()
-            For Each item As ToolStripItem In w.main.WindowsMenu.DropDownItems
-                If item.Text.EndsWith("Figure 1") Then item.PerformClick()
-            Next
-            w.main.WindowsMenu.HideDropDown()
+            w.Fenetres("Figure 1")
             Assert.Same(w.f, w.main.ActiveMdiChild)
             Assert.Equal("segment", Ob(w, 3).type)
         End Using

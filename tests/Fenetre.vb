@@ -28,6 +28,18 @@ Public Class Fenetre
     End Sub
 
     ''' <summary>
+    ''' Activates the figure of this title through the list of the Fenêtres menu.
+    ''' </summary>
+    Public Sub Fenetres(ByVal titre As String)
+        main.WindowsMenu.ShowDropDown()
+        Application.DoEvents()
+        For Each item As ToolStripItem In main.WindowsMenu.DropDownItems
+            If item.Text.EndsWith(titre) Then item.PerformClick()
+        Next
+        main.WindowsMenu.HideDropDown()
+    End Sub
+
+    ''' <summary>
     ''' Moves to (x, y), then clicks there.
     ''' </summary>
     Public Sub Clic(ByVal x As Integer, ByVal y As Integer)

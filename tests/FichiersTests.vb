@@ -268,13 +268,24 @@ Public Class FichiersTests
             Application.DoEvents()
             Assert.NotEqual(a.Left, b.Left)
             Assert.NotEqual(a.Top, b.Top)
-            w.main.WindowsMenu.ShowDropDown()
-            Application.DoEvents()
-            For Each item As ToolStripItem In w.main.WindowsMenu.DropDownItems
-                If item.Text.EndsWith("Figure 1") Then item.PerformClick()
-            Next
-            w.main.WindowsMenu.HideDropDown()
+            w.Fenetres("Figure 1")
             Assert.Same(a, w.main.ActiveMdiChild)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Back to a drawn figure through the Fenêtres list right after Nouveau: its view has not moved.
+    ''' </summary>
+    <Fact>
+    Public Sub Fenetres_retour_a_une_figure_garde_sa_vue()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(300, 400) : w.Clic(500, 400)
+            Dim vue As Point = w.f.AutoScrollPosition
+            w.main.NewToolStripMenuItem.PerformClick()
+            w.Fenetres("Figure 1")
+            Assert.Same(w.f, w.main.ActiveMdiChild)
+            Assert.Equal(vue, w.f.AutoScrollPosition)
         End Using
     End Sub
 
