@@ -48,7 +48,7 @@ Partial Public Class Figure
                         p_S.Add_Point(points.Item(points.Count))
                     Next
                     If p.order = 0 Then
-                        Add_Sym_p(points.Item(o.point_fin), points.Item(points.Count - n_p - 1), "figure")
+                        Add_Sym_p(points.Item(o.point_fin), points.Item(points.Count - n_p), "figure")
                     Else
                         Add_Sym_p(points.Item(o.point_fin), p, "figure")
                     End If

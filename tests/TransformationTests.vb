@@ -117,6 +117,20 @@ Public Class TransformationTests
     End Sub
 
     <Fact>
+    Public Sub Symetrie_centrale_d_un_polygone_regulier_par_un_centre_libre()
+        ' The last point of a regular polygon is its centre; its image is taken through the new one.
+        Using w As New Fenetre
+            w.main.PolygoneRegulierToolStripMenuItem.PerformClick()
+            w.Clic(300, 300) : w.Clic(300, 200) : w.Clic(317, 202)
+            Outil(w, w.main.SymétrieCentraleToolStripMenuItem)
+            w.Clic(350, 250)
+            w.Clic(600, 300)
+            Assert.Equal("polygone_r", w.f.myfigure.objets(w.f.myfigure.objets.Count).type)
+            Assert.Equal("900,400 800,300 800,300 900,200 900,200 1000,300 1000,300 900,400 900,300", Coords(w))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Symetrie_axiale_d_un_triangle_une_seule_fois()
         Using w As New Fenetre
             Dim fig As Figure = w.f.myfigure
