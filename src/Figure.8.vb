@@ -85,8 +85,8 @@ Partial Public Class Figure
                         get_quatrieme_point.old_xx = get_quatrieme_point.xx
                         get_quatrieme_point.old_yy = get_quatrieme_point.yy
                     Else
-                        get_quatrieme_point.xx = p1.xx + p3.yy * 100 / t2
-                        get_quatrieme_point.yy = p1.yy - p3.xx * 100 / t2
+                        get_quatrieme_point.xx = p1.xx + (p3.yy - p1.yy) * 100 / t1
+                        get_quatrieme_point.yy = p1.yy - (p3.xx - p1.xx) * 100 / t1
                         get_quatrieme_point.old_xx = get_quatrieme_point.xx
                         get_quatrieme_point.old_yy = get_quatrieme_point.yy
 
@@ -225,6 +225,7 @@ Partial Public Class Figure
             Case Color.White
                 objets.Item(m).couleur_trait = "blanc"
         End Select
+        crayon.Dispose()
 
         Select Case MDIParent1.type_trait
             Case "normal"
