@@ -168,7 +168,7 @@ Partial Public Class Figure
                     points(n_1).yy = (point_a.yy + point_b.yy) / 2
                     points(n_1).old_xx = points(n_1).xx
                     points(n_1).old_yy = points(n_1).yy
-
+                    Return True
 
                 Else
 
@@ -199,8 +199,8 @@ Partial Public Class Figure
                     For n = 1 To objets.Count
                         objet_milieu = objets.Item(n)
                         If objet_milieu.type = "mediatrice" And b Then
-                            point2 = points.Item(objet_milieu.point_debut)
-                            point3 = points.Item(objet_milieu.point_debut + 1)
+                            point2 = points.Item(objet_milieu.point_debut + 2)
+                            point3 = points.Item(objet_milieu.point_debut + 3)
 
                             If (point2.order = point_a.order And point3.order = point_b.order) Or _
                                 (point2.order = point_b.order And point3.order = point_a.order) Then
@@ -225,16 +225,18 @@ Partial Public Class Figure
                                 'recherche milieu du/des 2 pt d'origine de la perpendiculaire
                                 For x = 1 To objets.Count
                                     obj = objets.Item(x) 'parcours des objets
-                                    pt = points.Item(obj.point_debut)
-                                    point5 = points.Item(obj.point_debut + 1)
-                                    point3 = points.Item(obj.point_debut + 2)
-                                    If obj.type = "milieu" And ((pt.order = point_a.order And point5.order = point_b.order) Or _
-                                        (pt.order = point_b.order) And point5.order = point_a.order) And (point3.order = point2.order) Then
+                                    If obj.type = "milieu" Then
+                                        pt = points.Item(obj.point_debut)
+                                        point5 = points.Item(obj.point_debut + 1)
+                                        point3 = points.Item(obj.point_debut + 2)
+                                        If obj.type = "milieu" And ((pt.order = point_a.order And point5.order = point_b.order) Or _
+                                            (pt.order = point_b.order) And point5.order = point_a.order) And (point3.order = point2.order) Then
 
-                                        b = False
-                                        objets.Item(n).visible = True
-                                        objets.Item(x).visible = True
-                                        points.Item(obj.point_fin).visible = True
+                                            b = False
+                                            objets.Item(n).visible = True
+                                            objets.Item(x).visible = True
+                                            points.Item(obj.point_fin).visible = True
+                                        End If
                                     End If
 
                                 Next x
@@ -322,6 +324,7 @@ Partial Public Class Figure
                         'création des points
                         Add_Point(point_a) 'A
                         Add_Point(point_b) 'B
+                        Return True
                     End If
 
                 End If

@@ -267,6 +267,24 @@ Public Class ConstructionTests
             Assert.Equal(200.0, Pt(w, 1).xx, 3)
             Assert.Equal(200.0, Pt(w, 1).yy, 3)
             Assert.True(Sombre(w, 100, 300))
+            w.Clic(100, 100) : w.Clic(300, 300)
+            Assert.Equal(1, w.f.myfigure.objets.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Mediatrice_apres_une_perpendiculaire_aux_memes_points()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 100)
+            w.main.PerpendiculaireToolStripMenuItem.PerformClick()
+            w.Clic(200, 300) : w.Clic(250, 100)
+            ' The last objet is a free point, with a single point.
+            w.main.PointLibreToolStripMenuItem.PerformClick()
+            w.Clic(500, 500)
+            w.main.MédiatriceToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 100)
+            Assert.Equal("mediatrice", Ob(w, w.f.myfigure.objets.Count).type)
         End Using
     End Sub
 
@@ -279,6 +297,14 @@ Public Class ConstructionTests
             Assert.Equal(200.0, Pt(w, 1).xx, 3)
             Assert.Equal(200.0, Pt(w, 2).xx, 3)
             Assert.True(Sombre(w, 200, 50))
+        End Using
+        ' A straight angle away from the origin: the bisector is perpendicular at the vertex.
+        Using w As New Fenetre
+            w.main.BissectriceToolStripMenuItem.PerformClick()
+            w.Clic(100, 300) : w.Clic(200, 300) : w.Clic(300, 300)
+            Assert.Equal(200.0, Pt(w, 2).xx, 3)
+            Assert.Equal(200.0, Pt(w, 2).yy, 3)
+            Assert.True(Sombre(w, 200, 100))
         End Using
     End Sub
 
