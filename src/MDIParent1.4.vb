@@ -57,10 +57,10 @@ Partial Public Class MDIParent1
 
                 Try
                     currentRow = MyReader.ReadFields()
-                    ' Any other first field marks the file as invalid. succes = False then stops
-                    ' every later loop, since each While tests it, and the window is closed at the
-                    ' end instead of shown.
-                    If currentRow(0) <> "Fichier GDL version 1.5" Then
+                    ' An empty file (no row) or any other first field marks the file as invalid.
+                    ' succes = False then stops every later loop, since each While tests it, and
+                    ' the window is closed at the end instead of shown.
+                    If currentRow Is Nothing OrElse currentRow(0) <> "Fichier GDL version 1.5" Then
                         MsgBox("Type de fichier non valide !")
                         succes = False
                     End If
@@ -592,6 +592,10 @@ Partial Public Class MDIParent1
                     Catch ex As Microsoft.VisualBasic.FileIO.MalformedLineException
                         MsgBox("Ligne " & ex.Message & _
                         "invalide : impossible d'ouvrir le fichier !")
+                        succes = False
+                    Catch ex As Exception
+                        ' An index outside the loaded objets, points or labels.
+                        MsgBox("Type de fichier non valide !")
                         succes = False
                     End Try
 

@@ -20,11 +20,11 @@ Partial Public Class MDIParent1
             Output = ActiveMdiChild
             Nom_Du_Fichier = Output.Text
             If Nom_Du_Fichier.Contains(":\") = True Or Nom_Du_Fichier.StartsWith("/") Then
-                ' save_figure only appends, so the old file has to be deleted first or the new
-                ' figure would be added after the old content. If the file is gone from disk,
-                ' DeleteFile throws and the Catch shows the error without saving.
-                My.Computer.FileSystem.DeleteFile(Nom_Du_Fichier)
-                save_figure(Nom_Du_Fichier, Output)
+                ' The figure is written to a file beside the old one, which it replaces only once
+                ' written whole: a failed write leaves the old file in place, and a file gone from
+                ' disk is written anew.
+                save_figure(Nom_Du_Fichier & "~", Output)
+                My.Computer.FileSystem.MoveFile(Nom_Du_Fichier & "~", Nom_Du_Fichier, True)
             Else
                 Dim sauver_sous As New SaveFileDialog
                 sauver_sous.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
@@ -32,11 +32,9 @@ Partial Public Class MDIParent1
                 If sauver_sous.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     Dim fichier_cible As String
                     fichier_cible = sauver_sous.FileName
-                    ' Deleted for the same reason as the in-place save: save_figure appends.
-                    If My.Computer.FileSystem.FileExists(fichier_cible) Then
-                        My.Computer.FileSystem.DeleteFile(fichier_cible)
-                    End If
-                    save_figure(fichier_cible, Output)
+                    ' Written beside and moved over an existing file, as in the in-place save.
+                    save_figure(fichier_cible & "~", Output)
+                    My.Computer.FileSystem.MoveFile(fichier_cible & "~", fichier_cible, True)
                     ' The title becomes the path only after a successful save, which is what lets
                     ' the next Save skip the dialog.
                     Output.Text = fichier_cible
@@ -57,12 +55,11 @@ Partial Public Class MDIParent1
             fichier_cible = sauver_sous.FileName
             Dim Output As New Form1
             Try
-                If My.Computer.FileSystem.FileExists(fichier_cible) Then
-                    ' Deleted before any write, because save_figure appends to an existing file.
-                    My.Computer.FileSystem.DeleteFile(fichier_cible)
-                End If
                 Output = ActiveMdiChild
-                save_figure(fichier_cible, Output)
+                ' An existing file is replaced only once the figure is written whole, so a failed
+                ' write (no figure window open, for one) leaves it in place.
+                save_figure(fichier_cible & "~", Output)
+                My.Computer.FileSystem.MoveFile(fichier_cible & "~", fichier_cible, True)
                 Output.Text = fichier_cible
             Catch ex As Exception
                 MsgBox("Impossible d'enregistrer la figure !")
@@ -73,12 +70,12 @@ Partial Public Class MDIParent1
     ''' <summary>
     ''' Writes the figure as "key : value" lines in a fixed order: header, objects, a '$' separator,
     ''' points, a '&amp;' separator, labels, then the footer. Each value is converted with '&amp;',
-    ''' so numbers follow the current culture (1.5 becomes "1,5" under a French culture). Every
-    ''' field is a separate append call. If an exception is raised partway through, a partial file
-    ''' stays on disk.
+    ''' so numbers follow the current culture (1.5 becomes "1,5" under a French culture). The
+    ''' header starts the file afresh and every other field is a separate append call. If an
+    ''' exception is raised partway through, a partial file stays on disk.
     ''' </summary>
     Private Sub save_figure(ByVal Filename As String, ByVal fenetre_figure As GDL.Form1)
-        My.Computer.FileSystem.WriteAllText(Filename, "Fichier GDL version 1.5" & vbCrLf, True)
+        My.Computer.FileSystem.WriteAllText(Filename, "Fichier GDL version 1.5" & vbCrLf, False)
         My.Computer.FileSystem.WriteAllText(Filename, "A ne modifier à la main qu'en connaissance de cause !" & vbCrLf, True)
         My.Computer.FileSystem.WriteAllText(Filename, vbCrLf, True)
         My.Computer.FileSystem.WriteAllText(Filename, "****************************", True)

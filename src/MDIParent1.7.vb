@@ -152,11 +152,10 @@ Partial Public Class MDIParent1
                 ' A title holding ":\" or starting with "/" is taken as the path the figure was
                 ' already saved to; any other title goes through the Save dialog.
                 If DirName.Contains(":\") Or DirName.StartsWith("/") Then
-                    ' The old file is deleted before save_figure writes. A failure in save_figure
-                    ' leaves no file at that path. DeleteFile throws if the file is gone, which
-                    ' lands in the Catch.
-                    My.Computer.FileSystem.DeleteFile(DirName)
-                    save_figure(DirName, mychild)
+                    ' The figure is written to a file beside the old one, which it replaces only
+                    ' once written whole: a failure in save_figure leaves the old file in place.
+                    save_figure(DirName & "~", mychild)
+                    My.Computer.FileSystem.MoveFile(DirName & "~", DirName, True)
                 Else
                     Dim saveFile1 As New SaveFileDialog
                     saveFile1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
@@ -164,12 +163,10 @@ Partial Public Class MDIParent1
                     If saveFile1.ShowDialog(Me) = DialogResult.OK Then
                         Dim MyFileName As String
                         MyFileName = saveFile1.FileName
-                        ' DeleteFile throws on a missing file, hence the check. The dialog's own
-                        ' overwrite prompt has already been answered.
-                        If My.Computer.FileSystem.FileExists(MyFileName) = True Then
-                            My.Computer.FileSystem.DeleteFile(MyFileName)
-                        End If
-                        save_figure(MyFileName, mychild)
+                        ' The dialog's own overwrite prompt has already been answered; an existing
+                        ' file is replaced only once the figure is written whole.
+                        save_figure(MyFileName & "~", mychild)
+                        My.Computer.FileSystem.MoveFile(MyFileName & "~", MyFileName, True)
                         ' Storing the full path as the title sends the next save down the ":\"
                         ' branch.
                         mychild.Text = MyFileName
@@ -177,10 +174,13 @@ Partial Public Class MDIParent1
                 End If
             Catch ex As Exception
                 MsgBox("Impossible d'enregistrer la figure !")
+                ' The window stays open so that the figure can still be saved.
+                e.Cancel = True
+                Exit Sub
             End Try
         End If
         ' file_saving is true only while the child closes. The child is closed whatever the
-        ' answer, and even if saving failed.
+        ' answer, unless saving failed.
         file_saving = True
         mychild.Close()
         file_saving = False

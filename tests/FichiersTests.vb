@@ -169,7 +169,7 @@ Public Class FichiersTests
     <Fact>
     Public Sub Fichier_invalide_ou_disparu_donne_un_message()
         Dim d As String = Dossier()
-        Dim faux As String = Path.Combine(d, "faux.gdl"), parti As String = Path.Combine(d, "parti.gdl")
+        Dim faux As String = Path.Combine(d, "faux.gdl"), parti As String = Path.Combine(d, "parti", "parti.gdl")
         File.WriteAllText(faux, "bonjour" & vbCrLf)
         Using w As New Fenetre
             w.Repondre(DialogResult.OK)
@@ -181,6 +181,33 @@ Public Class FichiersTests
             w.main.SaveToolStripMenuItem.PerformClick()
             Assert.Contains("Impossible d'enregistrer la figure !", w.messages)
             Assert.False(File.Exists(parti))
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' J6 on a figure whose folder has moved: the save fails, the window stays open with its
+    ''' figure, and Enregistrer sous still saves it.
+    ''' </summary>
+    <Fact>
+    Public Sub Fermer_apres_un_echec_d_enregistrement_garde_la_figure()
+        Dim d As String = Dossier()
+        Dim fichier As String = Path.Combine(d, "sous", "a.gdl"), autre As String = Path.Combine(d, "b.gdl")
+        Directory.CreateDirectory(Path.Combine(d, "sous"))
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100)
+            w.Clic(250, 120)
+            w.Choisir(fichier)
+            w.main.SaveToolStripMenuItem.PerformClick()
+            Directory.Move(Path.Combine(d, "sous"), Path.Combine(d, "ailleurs"))
+            w.Repondre(DialogResult.Yes)
+            w.f.Close()
+            Application.DoEvents()
+            Assert.Contains("Impossible d'enregistrer la figure !", w.messages)
+            Assert.Equal(1, w.main.MdiChildren.Length)
+            w.Choisir(autre)
+            w.main.SaveAsToolStripMenuItem.PerformClick()
+            Assert.Equal(1, Segments(autre))
         End Using
     End Sub
 
