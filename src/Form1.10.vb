@@ -92,7 +92,7 @@ Partial Public Class Form1
                         ' Only a plain polygon stores its first vertex in the figure at once.
                         ' Other operations keep it in points_polygone only.
                         If MDIParent1.type_d_operation = "draw_polygone" Then myfigure.Add_Objet(point_courant_0)
-                        If MDIParent1.type_d_operation = "polygone_r" Then
+                        If MDIParent1.type_d_operation = "draw_polygone_r" Then
                             Me.Draw_Blinking_Point(point_courant_0)
                         Else
                             Me.Select_Object(New Objet(point_courant_0))

@@ -191,7 +191,11 @@ Public Class ConstructionTests
     Public Sub Polygone_regulier_nombre_de_cotes_selon_le_balayage()
         Using w As New Fenetre
             w.main.PolygoneRegulierToolStripMenuItem.PerformClick()
-            w.Clic(300, 300) : w.Clic(300, 200) : w.Clic(317, 202)
+            w.Clic(300, 300)
+            ' The centre blinks as a point; it does not join the selection.
+            Assert.True(w.f.Timer_Clignotant_p.Enabled)
+            Assert.Equal(0, w.f.objects_selected.objets.Count)
+            w.Clic(300, 200) : w.Clic(317, 202)
             Assert.Equal("polygone_r", Ob(w, 6).type)
             Assert.Equal(400.0, Pt(w, 2).xx, 3)
             Assert.Equal(300.0, Pt(w, 2).yy, 3)
