@@ -381,6 +381,7 @@ Partial Public Class Form1
                     Dim point_polygone As Point_Figure
                     point_polygone = points_to_move.objets(i2)
                     If point_polygone.o.type_parent = "polygone_r" And point_selected.o.ordre_parent = point_polygone.o.ordre_parent Then
+                        next_point = True
                         For Each j1 In lst_point_parent
                             If point_polygone.o.ordre_parent = j1 Then next_point = False
                         Next
@@ -448,6 +449,7 @@ Partial Public Class Form1
                 'on n'effectue pas le déplacement s'il s'agit d'un point d'un polygone régulier définit 
                 'par un autre point ou un autre polygone régulier
                 If point_a_deplacer.o.type_parent = "polygone_r" Then
+                    point_parent_moved = True
                     For Each j1 As Integer In lst_point_parent
                         If point_a_deplacer.o.ordre_parent = j1 Then point_parent_moved = False
                     Next

@@ -109,6 +109,23 @@ Public Class SelectionTests
         End Using
     End Sub
 
+    ' Dragging a regular polygon with a vertex of another one still turns the other about its
+    ' centre.
+    <Fact>
+    Public Sub Glisser_un_polygone_regulier_et_le_sommet_d_un_autre()
+        Using w As New Fenetre
+            w.main.PolygoneRegulierToolStripMenuItem.PerformClick()
+            w.Clic(300, 300) : w.Clic(300, 200) : w.Clic(317, 202)
+            w.Clic(600, 300) : w.Clic(600, 200) : w.Clic(617, 202)
+            w.main.SélectionnerToolStripMenuItem.PerformClick()
+            w.Clic(350, 250) : w.Clic(700, 300)
+            Glisser(w, 700, 300, 700, 340)
+            Assert.Equal(340.0, Point(w, 9).yy)
+            Assert.Equal(560.0, Point(w, 13).xx, 6)
+            Assert.Equal(400.0, Point(w, 13).yy, 6)
+        End Using
+    End Sub
+
     ' J17: hiding a point and a segment; while the tool is on the hidden point shows as a cross,
     ' after leaving it nothing is drawn; a second click shows them again.
     <Fact>
