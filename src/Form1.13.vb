@@ -130,6 +130,7 @@ Partial Public Class Form1
                     Dim myPen As New Pen(Color.Red)
                     myPen.DashStyle = Drawing2D.DashStyle.Dash
                     g.DrawEllipse(myPen, Get_Square_Circle(ZeroPoint, FirstPoint))
+                    myPen.Dispose()
                 ElseIf HaveZeroPoint = True And HaveFirstPoint = True Then
 
                     draw_polygone_r(point_courant_0, point_courant, SecondPoint)
@@ -169,6 +170,7 @@ Partial Public Class Form1
         p1 = New Point_Figure(p)
         p2 = pS.points(1)
         g.DrawLine(reglage_tracé, p1.To_Point, p2.To_Point)
+        If blank <> "" Then reglage_tracé.Dispose()
         g.Dispose()
     End Sub
     Public Sub fill_polygone(ByVal pS As Point_Figure_S, ByVal p As Point, ByVal br As Brush)
@@ -201,7 +203,7 @@ Partial Public Class Form1
         g = PictureBox1.CreateGraphics
         reglage_graphics(g)
 
-        g.DrawPath(Pens.Red, gP)
+        g.FillPath(br, gP)
 
         g.Dispose()
     End Sub
@@ -254,6 +256,7 @@ Partial Public Class Form1
                 points_polygone.Add_Point(p01)
                 g.DrawLine(reglage_tracé, p0.To_Point, p01.To_Point)
             Next
+            If blank <> "" Then reglage_tracé.Dispose()
             g.Dispose()
         End If
 
@@ -345,6 +348,7 @@ Partial Public Class Form1
                 Draw_Point(Brushes.White, SecondPoint, "blanc", False)
                 Draw_Cercle_Circonscrit(myPen, ZeroPoint, FirstPoint, SecondPoint)
         End Select
+        myPen.Dispose()
         g.Dispose()
     End Sub
     'déplacement des objets multiples sélectionnés
