@@ -165,11 +165,11 @@ Partial Public Class Form1
                     Select Case p.o1.type
                         Case "segment", "vecteur", "cote"
                             ' Clamps to end a when the drag would pass it. The test compares the
-                            ' full drag length, not its projection, with the distance to a.
-                            If scal < 0 And norme(T1) > norme(New Vecteur(p, a)) Then
+                            ' drag's projection on ab with the distance to a.
+                            If scal < 0 And norme(t) > norme(New Vecteur(p, a)) Then
                                 t = New Vecteur(p, a)
                                 myfigure.points.item(p.order).o1.position = 0
-                            ElseIf scal > 0 And norme(T1) > norme(New Vecteur(p, b)) Then
+                            ElseIf scal > 0 And norme(t) > norme(New Vecteur(p, b)) Then
 
                                 t = New Vecteur(p, b)
                                 myfigure.points.item(p.order).o1.position = 1
@@ -180,7 +180,7 @@ Partial Public Class Form1
 
                         Case "demi_droite"
 
-                            If scal < 0 And norme(T1) > norme(New Vecteur(p, a)) Then
+                            If scal < 0 And norme(t) > norme(New Vecteur(p, a)) Then
                                 t = New Vecteur(p, a)
                                 myfigure.points.item(p.order).o1.position = 0
 
