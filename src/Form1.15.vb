@@ -530,8 +530,8 @@ Partial Public Class Form1
                         Else
                             ' Reached when AC and the rescaled AB cancel, that is when B and C lie
                             ' on opposite sides of A on one line.
-                            myfigure.points(last_p).xx = before_point.xx + oriented_point.yy * 100 / longueur_ac
-                            myfigure.points(last_p).yy = before_point.yy - oriented_point.xx * 100 / longueur_ac
+                            myfigure.points(last_p).xx = before_point.xx + (oriented_point.yy - before_point.yy) * 100 / longueur_ac
+                            myfigure.points(last_p).yy = before_point.yy - (oriented_point.xx - before_point.xx) * 100 / longueur_ac
                         End If
 
                     Else
