@@ -838,10 +838,10 @@ Public Class Pannel_Object
                     form_courante.point_courant_2.yy = (2 * form_courante.point_courant_2.yy + form_courante.point_courant.yy) / 3
                     form_courante.point_courant_2.order = form_courante.myfigure.objets.Count
                 End If
-                ' Both sides of Or are evaluated, so
-                ' points_polygone.points(1) is read whatever the operation. Exact coordinate
-                ' equality with the first vertex closes the polygon.
-                If MDIParent1.type_d_operation <> "draw_polygone" Or (form_courante.point_courant_2.xx = form_courante.points_polygone.points(1).xx And form_courante.point_courant_2.yy = form_courante.points_polygone.points(1).yy) Then
+                ' As in the object branch, OrElse reads points_polygone.points(1) for
+                ' draw_polygone alone. Exact coordinate equality with the first vertex closes the
+                ' polygon.
+                If MDIParent1.type_d_operation <> "draw_polygone" OrElse (form_courante.point_courant_2.xx = form_courante.points_polygone.points(1).xx And form_courante.point_courant_2.yy = form_courante.points_polygone.points(1).yy) Then
                     form_courante.Finalise_Object()
                     form_courante.HaveZeroPoint = False
                     form_courante.HaveFirstPoint = False

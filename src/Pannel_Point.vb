@@ -298,7 +298,7 @@ Public Class Pannel_Point
                     f.HaveFirstPoint = True
                 Else
                     f.point_courant_2 = f.close_points.points(i)
-                    f.Select_Object(New Objet(f.point_courant))
+                    f.Select_Object(New Objet(f.point_courant_2))
                     f.HaveSecondPoint = True
                 End If
 
@@ -469,7 +469,7 @@ Public Class Pannel_Point
                         ' later pick has the same coordinates as its first vertex, item 1 of
                         ' points_polygone. Every other tool in this group finishes on its third
                         ' pick.
-                        If MDIParent1.type_d_operation <> "draw_polygone" Or (f.point_courant_2.xx = f.points_polygone.points.Item(1).xx And f.point_courant_2.yy = f.points_polygone.points.Item(1).yy) Then
+                        If MDIParent1.type_d_operation <> "draw_polygone" OrElse (f.point_courant_2.xx = f.points_polygone.points.Item(1).xx And f.point_courant_2.yy = f.points_polygone.points.Item(1).yy) Then
                             f.Finalise_Object()
                         Else
                             f.points_polygone.Add_Point(f.point_courant_2)

@@ -395,6 +395,20 @@ Public Class ConstructionTests
         End Using
     End Sub
 
+    ' A triangle on two existing points ends on a third vertex picked in the panel.
+    <Fact>
+    Public Sub Panneau_points_troisieme_sommet_d_un_triangle()
+        Using w As New Fenetre
+            w.main.PointLibreToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 100)
+            w.Clic(400, 400) : w.Clic(405, 400)
+            w.main.TriangleToolStripMenuItem1.PerformClick()
+            w.Clic(102, 100) : w.Clic(302, 100) : w.Clic(402, 400)
+            Choisir(Of Pannel_Point)(w, "Point_2", "OnMouseDown")
+            Assert.Equal("triangle", Ob(w, w.f.myfigure.objets.Count).type)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub Panneau_objets_point_sur_le_choisi()
         Using w As New Fenetre
@@ -417,6 +431,25 @@ Public Class ConstructionTests
             Dim s As Objet = Ob(w, w.f.myfigure.objets.Count)
             Assert.Equal("segment", s.type)
             Assert.Equal("cercle", Pt(w, s.point_debut + 1).o1.type)
+        End Using
+    End Sub
+
+    ' A segment can end at a crossing of three lines picked in the panel, line then partner.
+    <Fact>
+    Public Sub Panneau_objets_segment_jusqu_a_une_intersection()
+        Using w As New Fenetre
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 300)
+            w.Clic(100, 300) : w.Clic(300, 100)
+            w.Clic(100, 200) : w.Clic(300, 200)
+            w.Clic(500, 500) : w.Clic(202, 201)
+            Choisir(Of Pannel_Object)(w, "Label1", "OnMouseClick")
+            w.Evenement("OnMouseMove", 202, 201)
+            Choisir(Of Pannel_Object)(w, "Label1", "OnMouseClick")
+            Dim s As Objet = Ob(w, w.f.myfigure.objets.Count)
+            Assert.Equal(4, w.f.myfigure.objets.Count)
+            Assert.Equal(200.0, Pt(w, s.point_debut + 1).xx, 3)
+            Assert.Equal(200.0, Pt(w, s.point_debut + 1).yy, 3)
         End Using
     End Sub
 
