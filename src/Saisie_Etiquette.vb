@@ -5,11 +5,11 @@
 Public Class Saisie_Etiquette
     Dim n As Integer = 0
     ''' <summary>
-    ''' True once a decimal point has been accepted, so a second one is refused.
+    ''' True when the last accepted entry holds a decimal point, so a second one is refused.
     ''' </summary>
     Dim virgule As Boolean = False
     ''' <summary>
-    ''' True while the entry carries a leading minus sign; the minus key toggles it.
+    ''' True when the last accepted entry carries a leading minus sign; the minus key toggles it.
     ''' </summary>
     Dim moins As Boolean = False
     ''' <summary>
@@ -68,9 +68,15 @@ Public Class Saisie_Etiquette
                     ' main-keyboard period is undone here too.
                     TextBox1.Text = ""
                     TextBox1.AppendText(s)
+                ElseIf e.KeyCode >= System.Windows.Forms.Keys.D0 And e.KeyCode <= System.Windows.Forms.Keys.D9 And TextBox1.SelectionStart > 0 AndAlso Not Char.IsDigit(TextBox1.Text, TextBox1.SelectionStart - 1) Then
+                    ' A top-row key is judged by the character it typed: a French keyboard gives
+                    ' & é " ' ( - è _ ç à there without Shift, and these are undone as well.
+                    TextBox1.Text = ""
+                    TextBox1.AppendText(s)
                 ElseIf e.KeyCode = System.Windows.Forms.Keys.Subtract Then
                     ' The typed minus is already in the text, so the sign is rebuilt: "12-"
                     ' becomes "-12", and "-12-" becomes "12" when the entry was already negative.
+                    moins = s.StartsWith("-")
                     If moins = True Then
                         For i = 0 To TextBox1.Text.Length - 1
                             If TextBox1.Text.Chars(i) <> "-" Then r = r & TextBox1.Text.Chars(i)
@@ -91,7 +97,9 @@ Public Class Saisie_Etiquette
                         s = r
                     End If
                 ElseIf e.KeyCode = System.Windows.Forms.Keys.Decimal Then
-                    ' A second point is dropped by restoring s.
+                    ' A second point is dropped by restoring s. A comma counts as a point too, as it
+                    ' does when the entry is read.
+                    virgule = s.Contains(".") Or s.Contains(",")
                     If virgule = True Then
                         TextBox1.Text = ""
                         TextBox1.AppendText(s)
@@ -114,10 +122,10 @@ Public Class Saisie_Etiquette
                 End If
 
             Case "draw_texte", "draw_etiquette"
-                ' While the prompt is shown, only the first character is kept, so a key typed in
-                ' front of the prompt survives. Return does not finish the entry at this stage.
+                ' While the prompt is shown, only what was typed in front of it is kept, so an arrow
+                ' key leaves the entry empty. Return does not finish the entry at this stage.
                 If TextBox1.Text.Contains("??? : entrez un") Then
-                    s = TextBox1.Text.Chars(0)
+                    s = TextBox1.Text.Substring(0, TextBox1.Text.IndexOf("??? : entrez un"))
                     TextBox1.Text = ""
                     TextBox1.AppendText(s)
                 ElseIf e.KeyCode = System.Windows.Forms.Keys.Return Then
@@ -161,6 +169,10 @@ Public Class Saisie_Etiquette
         Dim frm As New Form1
         Dimensions = Me.ClientRectangle
         frm = MDIParent1.ActiveMdiChild
+        ' A value being modified is the entry that Enter or a click elsewhere hands over until a
+        ' key changes it.
+        s = TextBox1.Text
+        MDIParent1.contenu_etiquette = s
         Select Case MDIParent1.type_d_operation
             Case "draw_nombre"
                 ' An empty box means a new entry. Text already set by the caller means an existing

@@ -13,7 +13,8 @@ Public Class EtiquettesTests
 
     ''' <summary>
     ''' Types into the open entry box as the keyboard does: each character replaces the selection,
-    ''' then its key comes up; vbCr is Enter, vbBack erases the last character. "-" and "." are the keypad keys.
+    ''' then its key comes up; vbCr is Enter, vbBack erases the last character. "-" and "." are the keypad keys,
+    ''' "&" the 1 key of a French keyboard.
     ''' </summary>
     Private Shared Sub Taper(ByVal w As Fenetre, ByVal texte As String)
         Dim t As TextBox = CType(GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w.f), Saisie_Etiquette).TextBox1
@@ -23,6 +24,7 @@ Public Class EtiquettesTests
                 k = Keys.Return
             ElseIf ch = vbBack Then
                 t.Text = t.Text.Substring(0, t.Text.Length - 1)
+                t.SelectionStart = t.Text.Length
                 k = Keys.Back
             Else
                 t.SelectedText = ch
@@ -32,6 +34,8 @@ Public Class EtiquettesTests
                     k = Keys.Subtract
                 ElseIf ch = "."c Then
                     k = Keys.Decimal
+                ElseIf ch = "&"c Then
+                    k = Keys.D1
                 ElseIf ch = " "c Then
                     k = Keys.Space
                 Else
@@ -134,6 +138,10 @@ Public Class EtiquettesTests
             Assert.Equal("nombre", e.type)
             Assert.Equal(-12.53, e.nombre)
             Assert.Equal("-12.53", w.f.etiquettes(1).Controls(1).Text)
+            ' A point erased with Backspace can be typed again; the 1 key of a French keyboard
+            ' types "&" without Shift, which is refused.
+            Poser(w, w.main.NombreToolStripMenuItem, 300, 150, "1." & vbBack & ".&5")
+            Assert.Equal("1.5", w.f.etiquettes(2).Controls(1).Text)
         End Using
     End Sub
 
@@ -242,6 +250,12 @@ Public Class EtiquettesTests
             Poser(w, w.main.NombreToolStripMenuItem, 300, 150, "8")
             ' In Nombre mode a click into the number's box opens it for editing.
             Dim t As TextBox = w.f.etiquettes(1).Controls(0)
+            ' Enter at once keeps the number shown.
+            w.f.PictureBox1.Focus()
+            t.Focus()
+            Application.DoEvents()
+            Taper(w, vbCr)
+            Assert.Equal(7.0, CType(w.f.myfigure.etiquettes(1), Etiquette).nombre)
             w.f.PictureBox1.Focus()
             t.Focus()
             Application.DoEvents()
@@ -255,6 +269,22 @@ Public Class EtiquettesTests
             Assert.Equal(1, w.f.myfigure.etiquettes.Count)
             Assert.Equal(8.0, CType(w.f.myfigure.etiquettes(1), Etiquette).nombre)
             Assert.Equal(1, CType(w.f.myfigure.etiquettes(1), Etiquette).order)
+        End Using
+    End Sub
+
+    ' A click elsewhere with the number unchanged keeps it, as Enter does.
+    <Fact>
+    Public Sub J47_clic_ailleurs_garde_le_nombre()
+        Using w As New Fenetre
+            Poser(w, w.main.NombreToolStripMenuItem, 200, 150, "7")
+            Poser(w, w.main.NombreToolStripMenuItem, 300, 150, "8")
+            Dim t As TextBox = w.f.etiquettes(1).Controls(0)
+            w.f.PictureBox1.Focus()
+            t.Focus()
+            Application.DoEvents()
+            w.Clic(400, 300)
+            Assert.Equal(2, w.f.myfigure.etiquettes.Count)
+            Assert.Equal(7.0, CType(w.f.myfigure.etiquettes(1), Etiquette).nombre)
         End Using
     End Sub
 
