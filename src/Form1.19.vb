@@ -7,8 +7,9 @@ Partial Public Class Form1
     'Function ...On Mouse Leave...
     Private Sub PictureBox1_MouseLeave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseLeave
         ' The caption appears only while one of these exact prompts is shown, so a prompt's
-        ' wording must match these strings character for character.
-        If label_message.Text = "Ce nombre ?" Or label_message.Text = "Ce texte ?" Or label_message.Text = "Cette étiquette ?" Or label_message.Text = "Selon ce rapport ?" Or label_message.Text = "Selon cet angle ?" Then
+        ' wording must match these strings character for character, and only while an object is
+        ' near: Escape empties the close lists but leaves the prompt on screen.
+        If (label_message.Text = "Ce nombre ?" Or label_message.Text = "Ce texte ?" Or label_message.Text = "Cette étiquette ?" Or label_message.Text = "Selon ce rapport ?" Or label_message.Text = "Selon cet angle ?") And close_objects.objets.Count >= 1 Then
             Label_etiquette.Text = close_objects.objets(1).string_content
             Label_etiquette.Enabled = True
             ' Adding the picture box location turns drawing coordinates into form coordinates; the

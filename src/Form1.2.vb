@@ -351,7 +351,7 @@ Partial Public Class Form1
             ' Triangles and polygons own no points of their own here. They are removed only when
             ' marked.
             myfigure.objets.Remove(k)
-            For l = k + 1 To myfigure.objets.Count
+            For l = k To myfigure.objets.Count
               If myfigure.objets.Item(l).order <> -2 Then myfigure.objets.Item(l).order = myfigure.objets.Item(l).order - 1
             Next
           End If

@@ -83,9 +83,9 @@ Partial Public Class Form1
                 ' The first character of the TextBox name gives the kind: n number, t text, e
                 ' label.
                 If CType(t.Name(0), String) = "n" Then
-                    ' Text that is not a number, including empty text, throws InvalidCastException
-                    ' here.
-                    etiquette_courante.nombre = CType(t.Text, Double)
+                    ' The box can be typed in by hand, so its text is read as a number is entered:
+                    ' empty or other text gives the number read up to there.
+                    etiquette_courante.get_nombre(t.Text)
                     etiquette_courante.type = "nombre"
                     bb = True
                 ElseIf CType(t.Name(0), String) = "t" Then

@@ -399,4 +399,37 @@ Public Class EtiquettesTests
         End Using
     End Sub
 
+    ' Escape over a number empties the lists of what is near, the prompt stays on screen: leaving
+    ' the figure then shows no caption.
+    <Fact>
+    Public Sub J49_echap_puis_sortir_sans_legende()
+        Using w As New Fenetre
+            Poser(w, w.main.NombreToolStripMenuItem, 200, 150, "2")
+            w.main.SélectionnerToolStripMenuItem.PerformClick()
+            w.Evenement("OnMouseMove", 205, 155)
+            Assert.Equal("Ce nombre ?", w.f.label_message.Text)
+            w.f.Form1_KeyDown(w.f, New KeyEventArgs(Keys.Escape))
+            Signal(w.f.PictureBox1, "OnMouseLeave")
+            Assert.False(w.f.Label_etiquette.Visible)
+        End Using
+    End Sub
+
+    ' While a new number is being entered, a click into another number's box lets one type there
+    ' by hand; taking that box again from the figure opens the entry box.
+    <Fact>
+    Public Sub J47_nombre_tape_dans_sa_boite()
+        Using w As New Fenetre
+            Poser(w, w.main.NombreToolStripMenuItem, 200, 150, "7")
+            w.Clic(400, 300)
+            Dim t As TextBox = w.f.etiquettes(1).Controls(0)
+            t.Focus()
+            t.Text = "x"
+            w.Clic(500, 400)
+            t.Focus()
+            Application.DoEvents()
+            Dim boite As Saisie_Etiquette = GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w.f)
+            Assert.Equal("x", boite.TextBox1.Text)
+        End Using
+    End Sub
+
 End Class

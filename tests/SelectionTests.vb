@@ -381,4 +381,20 @@ Public Class SelectionTests
         End Using
     End Sub
 
+    ' Deleting a triangle keeps the order of the objet made after it equal to its index.
+    <Fact>
+    Public Sub Supprimer_un_triangle_avant_un_segment()
+        Using w As New Fenetre
+            w.main.TriangleToolStripMenuItem1.PerformClick()
+            w.Clic(100, 100) : w.Clic(300, 100) : w.Clic(100, 200)
+            w.main.SegmentToolStripMenuItem.PerformClick()
+            w.Clic(400, 300) : w.Clic(500, 300)
+            w.main.SupprimerToolStripMenuItem.PerformClick()
+            w.Clic(200, 100)
+            Dim n As Integer = w.f.myfigure.objets.Count
+            Assert.Equal("segment", Objet(w, n).type)
+            Assert.Equal(n, Objet(w, n).order)
+        End Using
+    End Sub
+
 End Class
