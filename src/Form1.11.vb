@@ -230,7 +230,7 @@ Partial Public Class Form1
                                     Finalise_Object()
                                 End If
                             End If
-
+                            Release_Label_Message()
                         End If
                     Else
                         If Not (HaveFirstPoint) Then

@@ -153,7 +153,7 @@ Partial Public Class Form1
                         ' Half-lines and lines have no two ends here, so they are never offered
                         ' whole for these tools.
                         Case "demi_droite"
-                            Return "Sur cette demi_droite ?"
+                            Return "Sur cette demi droite ?"
 
                         Case "droite", "mediatrice", "bissectrice", "parallele", "perpendiculaire"
                             Return "Sur cette droite ?"

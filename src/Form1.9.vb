@@ -47,7 +47,7 @@ Partial Public Class Form1
                     Else
                         ' Objects marked trace are always drawn onto the image, whatever sur_image
                         ' says.
-                        Draw_Object(a, True, "", False)
+                        Draw_Object(a, True, "", True)
                     End If
                 End If
             Next
