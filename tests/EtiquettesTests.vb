@@ -424,6 +424,7 @@ Public Class EtiquettesTests
             Dim t As TextBox = w.f.etiquettes(1).Controls(0)
             t.Focus()
             t.Text = "x"
+            Taper(w, "5")
             w.Clic(500, 400)
             t.Focus()
             Application.DoEvents()
