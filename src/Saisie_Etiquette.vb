@@ -3,7 +3,6 @@
 ''' mode comes from MDIParent1.type_d_operation.
 ''' </summary>
 Public Class Saisie_Etiquette
-    Dim n As Integer = 0
     ''' <summary>
     ''' True when the last accepted entry holds a decimal point, so a second one is refused.
     ''' </summary>
@@ -111,7 +110,6 @@ Public Class Saisie_Etiquette
                     ' Enter completes the shape on the active child with s as its content, then
                     ' disposes this form.
                     MDIParent1.contenu_etiquette = s
-                    frm = New Form1
                     frm = MDIParent1.ActiveMdiChild
                     frm.HaveFirstPoint = True
                     frm.Finalise_Object()
@@ -130,7 +128,6 @@ Public Class Saisie_Etiquette
                     TextBox1.AppendText(s)
                 ElseIf e.KeyCode = System.Windows.Forms.Keys.Return Then
                     MDIParent1.contenu_etiquette = s
-                    fm = New Form1
                     fm = MDIParent1.ActiveMdiChild
                     fm.HaveFirstPoint = True
                     fm.Finalise_Object()
@@ -145,7 +142,7 @@ Public Class Saisie_Etiquette
     End Sub
 
     Private Sub Saisie_Etiquette_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        Dim frm As New Form1
+        Dim frm As Form1
         ' Repositions the active child once this box is gone. Any failure, such as no active
         ' child, is ignored.
         Try
@@ -165,10 +162,8 @@ Public Class Saisie_Etiquette
     End Sub
 
     Private Sub Saisie_Etiquette_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Dimensions As New Rectangle
-        Dim frm As New Form1
-        Dimensions = Me.ClientRectangle
-        frm = MDIParent1.ActiveMdiChild
+        Dim Dimensions As Rectangle = Me.ClientRectangle
+        Dim frm As Form1 = MDIParent1.ActiveMdiChild
         ' A value being modified is the entry that Enter or a click elsewhere hands over until a
         ' key changes it.
         s = TextBox1.Text
@@ -231,9 +226,7 @@ Public Class Saisie_Etiquette
     End Sub
 
     Private Sub Saisie_Etiquette_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        Dim Dimensions As New Rectangle
-        Dimensions = Me.ClientRectangle
         ' Keeps the box filling the client area.
-        TextBox1.Bounds = Dimensions
+        TextBox1.Bounds = Me.ClientRectangle
     End Sub
 End Class
