@@ -201,8 +201,8 @@ Partial Public Class Form1
 
     Sub modify_param_transform(ByVal indice As Integer)
 
-        Dim courant_objet As Objet = New Objet
-        Dim courant_point As New Point_Figure
+        Dim courant_objet As Objet
+        Dim courant_point As Point_Figure
         Dim j As Integer
 
 

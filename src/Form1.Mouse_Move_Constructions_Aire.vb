@@ -58,7 +58,7 @@ Partial Public Class Form1
         ElseIf close_objects.objets.Count = 1 And PannelObjectIsDisplayed = False Then
 
             Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-            Dim pvf As New Point_Figure
+            Dim pvf As Point_Figure
             If HaveFirstPoint = False Then
 
                 pvf = Nearest_Point(ovf, point_courant)
@@ -165,8 +165,7 @@ Partial Public Class Form1
             ElseIf close_objects.objets.Count = 1 Then
 
                 Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                Dim pvf As New Point_Figure
-                pvf = Nearest_Point(ovf, point_courant)
+                Dim pvf As Point_Figure = Nearest_Point(ovf, point_courant)
                 Call Display_Label_Message(pvf, ovf.type)
 
             ElseIf close_objects.objets.Count > 1 Then
@@ -181,8 +180,7 @@ Partial Public Class Form1
                         If close_intersections.objets_s.Count = 0 Then
 
                             Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                            Dim pvf As New Point_Figure
-                            pvf = Nearest_Point(ovf, point_courant)
+                            Dim pvf As Point_Figure = Nearest_Point(ovf, point_courant)
 
                             If objet_courant.order = 0 Then
 
@@ -288,7 +286,7 @@ Partial Public Class Form1
             ElseIf close_objects.objets.Count = 1 Then
 
                 Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                Dim pvf As New Point_Figure
+                Dim pvf As Point_Figure
 
                 If HaveFirstPoint = False Then
                     pvf = Nearest_Point(ovf, point_courant)
@@ -312,8 +310,7 @@ Partial Public Class Form1
                         If close_intersections.objets_s.Count = 0 Then
 
                             Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                            Dim pvf As New Point_Figure
-                            pvf = Nearest_Point(ovf, point_courant)
+                            Dim pvf As Point_Figure = Nearest_Point(ovf, point_courant)
 
                             Call Display_Label_Message(pvf, "De quel objet ?")
                             Exit Sub
@@ -468,7 +465,7 @@ Partial Public Class Form1
                    PannelObjectIsDisplayed = False Then
 
                 Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                Dim pvf As New Point_Figure
+                Dim pvf As Point_Figure
                 If HaveFirstPoint = False Then
                     pvf = Nearest_Point(ovf, point_courant)
                 Else
@@ -668,7 +665,7 @@ Partial Public Class Form1
     Sub affiche_aire(ByVal o As Objet)
 
         Dim l_aire As Double = 0
-        Dim ooi As New Objet
+        Dim ooi As Objet
 
         If o.type = "cercle" Or o.type = "cercle_3_points" Then
             ooi = o

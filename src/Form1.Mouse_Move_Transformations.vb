@@ -163,7 +163,7 @@ Partial Public Class Form1
             ElseIf close_objects.objets.Count = 1 And PannelObjectIsDisplayed = False Then
                 Dim this_object As Objet
                 this_object = close_objects.objets.Item(1)
-                Dim a_point As New Point_Figure
+                Dim a_point As Point_Figure
                 ' The nearest point is measured from the cursor copy of the point currently being
                 ' entered: the first point before it is fixed, the second one after.
                 If HaveFirstPoint = False Then
@@ -297,7 +297,7 @@ Partial Public Class Form1
         ElseIf close_objects.objets.Count = 1 And PannelObjectIsDisplayed = False Then
             Dim this_object As Objet
             this_object = close_objects.objets.Item(1)
-            Dim a_point As New Point_Figure
+            Dim a_point As Point_Figure
             If HaveFirstPoint = False Then
                 a_point = Nearest_Point(this_object, point_courant)
                 If this_object.type = "cote" Then
