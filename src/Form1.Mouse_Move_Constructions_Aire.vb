@@ -39,11 +39,11 @@ Partial Public Class Form1
                 Display_Label_Message(CType(close_points.points.Item(1), Point_Figure), "De ce point ?")
             Else
 
-                Dim vpf As Point_Figure = CType(close_points.points.Item(1), Point_Figure)
+                Dim this_point As Point_Figure = CType(close_points.points.Item(1), Point_Figure)
                 ' The point already picked as the first point is not offered again as the centre
                 ' of symmetry.
-                If vpf.xx <> point_courant.xx Or vpf.yy <> point_courant.yy Then
-                    Display_Label_Message(vpf, "Par rapport à ce point ?")
+                If this_point.xx <> point_courant.xx Or this_point.yy <> point_courant.yy Then
+                    Display_Label_Message(this_point, "Par rapport à ce point ?")
                 End If
 
             End If
@@ -57,24 +57,24 @@ Partial Public Class Form1
 
         ElseIf close_objects.objets.Count = 1 And PannelObjectIsDisplayed = False Then
 
-            Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-            Dim pvf As Point_Figure
+            Dim this_object As Objet = CType(close_objects.objets.Item(1), Objet)
+            Dim a_point As Point_Figure
             If HaveFirstPoint = False Then
 
-                pvf = Nearest_Point(ovf, point_courant)
+                a_point = Nearest_Point(this_object, point_courant)
                 ' A side reports its parent shape's type, but only before the first point is
                 ' chosen.
                 If close_objects.objets.Item(1).type = "cote" Then
 
-                    Display_Label_Message(pvf, ovf.type_parent)
+                    Display_Label_Message(a_point, this_object.type_parent)
                 Else
-                    Display_Label_Message(pvf, ovf.type)
+                    Display_Label_Message(a_point, this_object.type)
                 End If
 
             Else
 
-                pvf = Nearest_Point(ovf, point_courant_2)
-                Display_Label_Message(pvf, ovf.type)
+                a_point = Nearest_Point(this_object, point_courant_2)
+                Display_Label_Message(a_point, this_object.type)
 
 
             End If
@@ -164,9 +164,9 @@ Partial Public Class Form1
 
             ElseIf close_objects.objets.Count = 1 Then
 
-                Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                Dim pvf As Point_Figure = Nearest_Point(ovf, point_courant)
-                Call Display_Label_Message(pvf, ovf.type)
+                Dim this_object As Objet = CType(close_objects.objets.Item(1), Objet)
+                Dim a_point As Point_Figure = Nearest_Point(this_object, point_courant)
+                Call Display_Label_Message(a_point, this_object.type)
 
             ElseIf close_objects.objets.Count > 1 Then
 
@@ -179,18 +179,18 @@ Partial Public Class Form1
                     If close_lines.objets.Count = close_objects.objets.Count Then
                         If close_intersections.objets_s.Count = 0 Then
 
-                            Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                            Dim pvf As Point_Figure = Nearest_Point(ovf, point_courant)
+                            Dim this_object As Objet = CType(close_objects.objets.Item(1), Objet)
+                            Dim a_point As Point_Figure = Nearest_Point(this_object, point_courant)
 
                             If objet_courant.order = 0 Then
 
                                 If MDIParent1.type_d_operation = "draw_parallele" Then
-                                    Call Display_Label_Message(pvf, "Parallèle à quelle ligne ?")
+                                    Call Display_Label_Message(a_point, "Parallèle à quelle ligne ?")
                                 Else
-                                    Call Display_Label_Message(pvf, "Perpendiculaire à quelle ligne ?")
+                                    Call Display_Label_Message(a_point, "Perpendiculaire à quelle ligne ?")
                                 End If
                             Else
-                                Call Display_Label_Message(pvf, "Sur quel objet ?")
+                                Call Display_Label_Message(a_point, "Sur quel objet ?")
                             End If
                             ' The Exit Sub calls skip the Release_Label_Message at the end of the
                             ' outer If, so the message stays on screen.
@@ -285,15 +285,15 @@ Partial Public Class Form1
 
             ElseIf close_objects.objets.Count = 1 Then
 
-                Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                Dim pvf As Point_Figure
+                Dim this_object As Objet = CType(close_objects.objets.Item(1), Objet)
+                Dim a_point As Point_Figure
 
                 If HaveFirstPoint = False Then
-                    pvf = Nearest_Point(ovf, point_courant)
-                    Call Display_Label_Message(pvf, ovf.type)
+                    a_point = Nearest_Point(this_object, point_courant)
+                    Call Display_Label_Message(a_point, this_object.type)
                 Else
-                    pvf = Nearest_Point(ovf, point_courant_2)
-                    Call Display_Label_Message(pvf, ovf.type)
+                    a_point = Nearest_Point(this_object, point_courant_2)
+                    Call Display_Label_Message(a_point, this_object.type)
 
                 End If
 
@@ -309,10 +309,10 @@ Partial Public Class Form1
 
                         If close_intersections.objets_s.Count = 0 Then
 
-                            Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                            Dim pvf As Point_Figure = Nearest_Point(ovf, point_courant)
+                            Dim this_object As Objet = CType(close_objects.objets.Item(1), Objet)
+                            Dim a_point As Point_Figure = Nearest_Point(this_object, point_courant)
 
-                            Call Display_Label_Message(pvf, "De quel objet ?")
+                            Call Display_Label_Message(a_point, "De quel objet ?")
                             Exit Sub
 
                         ElseIf close_intersections.objets_s.Count = 2 Then
@@ -464,14 +464,14 @@ Partial Public Class Form1
             ElseIf close_objects.objets.Count = 1 And _
                    PannelObjectIsDisplayed = False Then
 
-                Dim ovf As Objet = CType(close_objects.objets.Item(1), Objet)
-                Dim pvf As Point_Figure
+                Dim this_object As Objet = CType(close_objects.objets.Item(1), Objet)
+                Dim a_point As Point_Figure
                 If HaveFirstPoint = False Then
-                    pvf = Nearest_Point(ovf, point_courant)
+                    a_point = Nearest_Point(this_object, point_courant)
                 Else
-                    pvf = Nearest_Point(ovf, point_courant_2)
+                    a_point = Nearest_Point(this_object, point_courant_2)
                 End If
-                Call Display_Label_Message(pvf, ovf.type)
+                Call Display_Label_Message(a_point, this_object.type)
 
             ElseIf close_objects.objets.Count > 1 And _
                    PannelObjectIsDisplayed = False Then
@@ -572,9 +572,9 @@ Partial Public Class Form1
         If WhatMessage = "ThisObject" Then
 
             ' This relies on close_objects still holding the list from the last mouse move.
-            Dim omm As Objet = CType(close_objects.objets.Item(1), Objet)
+            Dim courant_objet As Objet = CType(close_objects.objets.Item(1), Objet)
 
-            affiche_aire(omm)
+            affiche_aire(courant_objet)
             PictureBox1.Refresh()
 
             '=================
@@ -665,19 +665,19 @@ Partial Public Class Form1
     Sub affiche_aire(ByVal o As Objet)
 
         Dim l_aire As Double = 0
-        Dim ooi As Objet
+        Dim objet_mesure As Objet
 
         If o.type = "cercle" Or o.type = "cercle_3_points" Then
-            ooi = o
+            objet_mesure = o
         Else
             ' Anything other than a circle is measured through its parent, so pointing at a side
             ' measures the whole shape.
-            ooi = CType(myfigure.objets.Item(o.ordre_parent), Objet)
+            objet_mesure = CType(myfigure.objets.Item(o.ordre_parent), Objet)
         End If
 
         'voir si l'objet ne porte pas déjà son aire
         For i = 1 To myfigure.etiquettes.Count
-            If myfigure.etiquettes(i).ordre_attache = ooi.order And myfigure.etiquettes(i).type = "aire" Then
+            If myfigure.etiquettes(i).ordre_attache = objet_mesure.order And myfigure.etiquettes(i).type = "aire" Then
                 MsgBox("La mesure d'aire de cet objet est déjà présente sur la figure")
                 Exit Sub
             End If
@@ -685,7 +685,7 @@ Partial Public Class Form1
 
         'unite de longueur to calculer la longueur avec échelle 1
         If unite_de_longueur > 0 Then
-            l_aire = calcul_aire(ooi.order, "alerte")
+            l_aire = calcul_aire(objet_mesure.order, "alerte")
 
             ' This rejects both a zero area and the crossed-polygon sentinel.
             If l_aire > 0 And l_aire <> 99999999999.0 Then
@@ -697,7 +697,7 @@ Partial Public Class Form1
                 point_courant_2 = point_courant
                 ' The label is tied to the measured object through order, and the duplicate check
                 ' above reads this value back via ordre_attache.
-                point_courant_2.order = ooi.order
+                point_courant_2.order = objet_mesure.order
                 HaveFirstPoint = True
 
                 Call Finalise_Object()
@@ -740,17 +740,17 @@ Partial Public Class Form1
                     Dim p2 As Double = Math.Sin(m2) * pc.xx - Math.Cos(m2) * pc.yy
                     'déterminer le point d'intersection entre les deux segments
 
-                    Dim hi As Boolean = False
+                    Dim intersection_trouvee As Boolean = False
                     Dim P As New Point_Figure
                     Try
                         P.xx = (Math.Cos(m1) * p2 - Math.Cos(m2) * p1) / det
                         P.yy = (Math.Sin(m1) * p2 - Math.Sin(m2) * p1) / det
-                        hi = True
+                        intersection_trouvee = True
                     Catch ex As Exception
 
                     End Try
 
-                    If hi Then
+                    If intersection_trouvee Then
 
                         ' Only the distance to side i's midpoint is compared, and the return
                         ' happens at the first crossing found.
@@ -775,14 +775,14 @@ Partial Public Class Form1
 
         If WhatMessage = "ThisObject" Then
 
-            Dim omm As Objet = CType(close_objects.objets.Item(1), Objet)
+            Dim courant_objet As Objet = CType(close_objects.objets.Item(1), Objet)
 
             ' A non-zero ordre_parent means the object belongs to a shape, and the shape receives
             ' the fill. Zero means the object itself is filled.
-            If omm.ordre_parent <> 0 Then
-                myfigure.objets.Item(omm.ordre_parent).couleur_remplissage = MDIParent1.couleur_remplissage
+            If courant_objet.ordre_parent <> 0 Then
+                myfigure.objets.Item(courant_objet.ordre_parent).couleur_remplissage = MDIParent1.couleur_remplissage
             Else
-                myfigure.objets.Item(omm.order).couleur_remplissage = MDIParent1.couleur_remplissage
+                myfigure.objets.Item(courant_objet.order).couleur_remplissage = MDIParent1.couleur_remplissage
 
             End If
             Call Redraw_Figure(True, "", False)
