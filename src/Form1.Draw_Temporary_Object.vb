@@ -266,8 +266,7 @@ Partial Public Class Form1
     ''' needs at least two entries.
     ''' </summary>
     Public Sub fill_polygone_r(ByVal br As Brush)
-        Dim p01 As New Point_Figure
-        p01 = points_polygone.points(points_polygone.points.Count)
+        Dim p01 As Point_Figure = points_polygone.points(points_polygone.points.Count)
         Dim pS2 As New Point_Figure_S
         For i = 1 To points_polygone.points.Count - 1
             pS2.points.Add(points_polygone.points(i))

@@ -509,9 +509,6 @@ Partial Public Class Form1
 
                     Dim pt_1, pt_2 As Point_Figure
 
-                    pt_1 = New Point_Figure
-                    pt_2 = New Point_Figure
-
                     ' A picked segment supplies its two endpoints. Otherwise the two clicked
                     ' points are used.
                     If objet_courant.order <> 0 Then
@@ -539,9 +536,6 @@ Partial Public Class Form1
                 Case "draw_milieu"
 
                     Dim pt_1, pt_2 As Point_Figure
-
-                    pt_1 = New Point_Figure
-                    pt_2 = New Point_Figure
 
                     If objet_courant.order <> 0 Then
 

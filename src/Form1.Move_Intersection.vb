@@ -233,7 +233,6 @@ Partial Public Class Form1
             myfigure.points(k).absent = False
             If myfigure.points(k).o.type_parent = "polygone_r" Or myfigure.points(k).o.type_parent = "polygone" Then
                 v1 = myfigure.points(k).o.ordre_parent
-                objett = New Objet
                 objett = myfigure.objets.Item(v1)
                 ' Restore every point of the parent polygon, from point_debut to point_fin.
                 For k2 = objett.point_debut To objett.point_fin
@@ -241,7 +240,6 @@ Partial Public Class Form1
                 Next
             ElseIf myfigure.points(k).o.type_parent = "triangle" Then
                 k1 = myfigure.points(k).o.ordre_parent
-                objett = New Objet
                 objett = myfigure.objets.Item(k1)
                 ' A triangle parent owns six consecutive points starting at point_debut, and all
                 ' six are restored.
@@ -286,7 +284,6 @@ Partial Public Class Form1
 
             If myfigure.points(k).o.type_parent = "polygone_r" Or myfigure.points(k).o.type_parent = "polygone" Then
                 ordd = myfigure.points(k).o.ordre_parent
-                objett = New Objet
                 objett = myfigure.objets.Item(ordd)
                 For k2 = objett.point_debut To objett.point_fin
                     myfigure.points(k2).absent = True
@@ -294,7 +291,6 @@ Partial Public Class Form1
             ElseIf myfigure.points(k).o.type_parent = "triangle" Then
 
                 ordd = myfigure.points(k).o.ordre_parent
-                objett = New Objet
                 objett = myfigure.objets.Item(ordd)
                 myfigure.points(objett.point_debut).absent = True
                 myfigure.points(objett.point_debut + 1).absent = True

@@ -86,8 +86,7 @@ Partial Public Class Form1
     Public Function Calcul_Deplacement(ByVal p As Point_Figure) As Vecteur
 
         Dim T1 As New Vecteur(FirstPoint, SecondPoint)
-        Dim t As New Vecteur
-        t = T1
+        Dim t As Vecteur = T1
         If p.o.type = "cote" AndAlso p.o.type_parent = "polygone_r" Then
             Dim c As Objet = myfigure.objets.item(p.o.ordre_parent)
             Dim pa1 As Point_Figure = myfigure.points.item(c.point_debut)

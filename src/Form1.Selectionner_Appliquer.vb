@@ -13,7 +13,7 @@ Partial Public Class Form1
     ''' </summary>
     Sub Selectionner_Appliquer()
 
-        Dim myselected_conjugate As New Point_Figure
+        Dim myselected_conjugate As Point_Figure
         Dim myobject As Objet
         Dim myobject_t As Objet
         Dim myobject_c As Objet
@@ -21,8 +21,6 @@ Partial Public Class Form1
         Dim mypoint As Point_Figure
 
         If WhatMessage = "ThisPoint" Then
-
-            mypoint = New Point_Figure
 
             ' Uses the first close point, so close_points must hold at least one point when the
             ' prompt is "ThisPoint".

@@ -150,7 +150,7 @@ Partial Public Class Form1
                         objet_courant = close_objects.objets(1)
                         HaveFirstPoint = True
                         If MDIParent1.type_d_operation = "mesure_de_distance" Then
-                            Dim ip As New Point_Figure, jp As New Point_Figure
+                            Dim ip, jp As Point_Figure
                             ' point_debut and point_fin are indexes into myfigure.points.
                             ip = myfigure.points(objet_courant.point_debut) : jp = myfigure.points(objet_courant.point_fin)
                             ' Add_Objet returning False means the same measure already exists. The
@@ -175,7 +175,7 @@ Partial Public Class Form1
                                 reinitialise_variables()
                             End If
                         ElseIf MDIParent1.type_d_operation = "unite" Then
-                            Dim ip As New Point_Figure, jp As New Point_Figure
+                            Dim ip, jp As Point_Figure
                             ip = myfigure.points(objet_courant.point_debut) : jp = myfigure.points(objet_courant.point_fin)
                             If myfigure.Add_Objet("unite", ip, jp) Then
                                 ' The raw distance becomes the unit. Later measures divide by it,
@@ -203,7 +203,7 @@ Partial Public Class Form1
                             objet_courant_0 = close_objects.objets(1)
                             point_courant_2 = Nearest_Point(objet_courant_0, point_courant_2)
                             If MDIParent1.type_d_operation = "mesure_de_distance" Then
-                                Dim ip As New Point_Figure, jp As New Point_Figure
+                                Dim ip, jp As Point_Figure
                                 ip = point_courant : jp = point_courant_2
                                 If myfigure.Add_Objet("mesure_de_distance", ip, jp) Then
                                     MDIParent1.contenu_etiquette = CStr(Distance(ip, jp) / unite_de_longueur)
@@ -218,7 +218,7 @@ Partial Public Class Form1
                                 End If
                             Else
                                 If MDIParent1.type_d_operation = "unite" Then
-                                    Dim ip As New Point_Figure, jp As New Point_Figure
+                                    Dim ip, jp As Point_Figure
                                     ip = point_courant : jp = point_courant_2
                                     If myfigure.Add_Objet("unite", ip, jp) Then
                                         unite_de_longueur = Distance(ip, jp)
