@@ -7,7 +7,6 @@ Partial Public Class Form1
 
         Dim ok As Boolean = False
 
-        Dim y As Integer
         Dim objet_courant_ As Objet
         Dim PictureBox_ As PictureBox
         Dim new_textbox As TextBox
@@ -21,7 +20,6 @@ Partial Public Class Form1
         Dim etiquettes_0, etiquettes_f As Collection
         Dim i, ord_etiquette As Integer
         Dim label_ As Label
-        Dim N As Integer
         Dim n0 As Integer
 
 
@@ -30,8 +28,6 @@ Partial Public Class Form1
 
         ' The timer is stopped before the figure changes.
         Timer_Clignotant_p.Enabled = False
-
-        y = myfigure.objets.Count
 
         If HaveFirstPoint Then
 
@@ -694,12 +690,10 @@ Partial Public Class Form1
 
                 If myfigure.objets.Item(1).type_parent <> Nothing Then
 
-                    N = myfigure.objets.Item(1).ordre_parent
-
                     ' A full redraw happens when the first object's ordre_parent equals the object
                     ' count, or when the last object has a fill colour. Otherwise only the newly
                     ' added last object is drawn.
-                    If N = myfigure.objets.Count Or myfigure.objets.Item(myfigure.objets.Count).couleur_remplissage <> Nothing Then
+                    If myfigure.objets.Item(1).ordre_parent = myfigure.objets.Count Or myfigure.objets.Item(myfigure.objets.Count).couleur_remplissage <> Nothing Then
 
                         Redraw_Figure(True)
 

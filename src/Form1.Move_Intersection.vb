@@ -17,7 +17,7 @@ Partial Public Class Form1
         Dim u, uu As Double
         Dim i1, i2, p1d, p2d, p1f, p2f, pi As Point_Figure
         Dim d, d1, d2, d3, b, bb, R, det, X1, X2 As Double
-        Dim ord, ordd, k2, k1, v1 As Integer
+        Dim ord, k2, k1 As Integer
         Dim objett As Objet
 
         Dim p_fin, p_centre, pr As Point_Figure
@@ -232,15 +232,13 @@ Partial Public Class Form1
             myfigure.points(k).old_yy = myfigure.points(k).yy
             myfigure.points(k).absent = False
             If myfigure.points(k).o.type_parent = "polygone_r" Or myfigure.points(k).o.type_parent = "polygone" Then
-                v1 = myfigure.points(k).o.ordre_parent
-                objett = myfigure.objets.Item(v1)
+                objett = myfigure.objets.Item(myfigure.points(k).o.ordre_parent)
                 ' Restore every point of the parent polygon, from point_debut to point_fin.
                 For k2 = objett.point_debut To objett.point_fin
                     myfigure.points(k2).absent = False
                 Next
             ElseIf myfigure.points(k).o.type_parent = "triangle" Then
-                k1 = myfigure.points(k).o.ordre_parent
-                objett = myfigure.objets.Item(k1)
+                objett = myfigure.objets.Item(myfigure.points(k).o.ordre_parent)
                 ' A triangle parent owns six consecutive points starting at point_debut, and all
                 ' six are restored.
                 myfigure.points(objett.point_debut).absent = False
@@ -283,15 +281,13 @@ Partial Public Class Form1
             myfigure.points(k).absent = True
 
             If myfigure.points(k).o.type_parent = "polygone_r" Or myfigure.points(k).o.type_parent = "polygone" Then
-                ordd = myfigure.points(k).o.ordre_parent
-                objett = myfigure.objets.Item(ordd)
+                objett = myfigure.objets.Item(myfigure.points(k).o.ordre_parent)
                 For k2 = objett.point_debut To objett.point_fin
                     myfigure.points(k2).absent = True
                 Next
             ElseIf myfigure.points(k).o.type_parent = "triangle" Then
 
-                ordd = myfigure.points(k).o.ordre_parent
-                objett = myfigure.objets.Item(ordd)
+                objett = myfigure.objets.Item(myfigure.points(k).o.ordre_parent)
                 myfigure.points(objett.point_debut).absent = True
                 myfigure.points(objett.point_debut + 1).absent = True
                 myfigure.points(objett.point_debut + 2).absent = True

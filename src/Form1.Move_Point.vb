@@ -23,8 +23,7 @@ Partial Public Class Form1
 
                         .points.item(k).moved = True
                         If .points.item(k).o.type_parent = "polygone_r" Then
-                            Dim p_ As Point_Figure = .points.item(k)
-                            Dim c As Objet = .objets.item(p_.o.ordre_parent)
+                            Dim c As Objet = .objets.item(.points.item(k).o.ordre_parent)
                             If k = c.point_debut Then
                                 n_points_moved += 2
                             End If

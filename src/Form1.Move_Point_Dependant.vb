@@ -193,7 +193,6 @@ Partial Public Class Form1
                     Dim previous_sym_p As Point_Figure
                     Dim previous_translation As Point_Figure
 
-                    Dim avoid_moved_point_w_transform As Boolean = False
                     Select Case from_point_w_transform
 
                         Case "sym_p", "homothetie", "rotation"

@@ -222,14 +222,9 @@ Partial Public Class Form1
                         End With
 
                     Else
-                        Dim oobj As Integer
-
                         ' With no recognised parent type, only the clicked object is changed,
                         ' found by its own order.
-                        oobj = close_objects.objets(1).order
-
-
-                        myfigure.objets(oobj).type_trait = MDIParent1.type_trait
+                        myfigure.objets(close_objects.objets(1).order).type_trait = MDIParent1.type_trait
 
                     End If
 
@@ -272,10 +267,7 @@ Partial Public Class Form1
                         End With
 
                     Else
-                        Dim oobj As Integer
-                        oobj = close_objects.objets(1).order
-
-                        myfigure.objets(oobj).epaisseur_trait = MDIParent1.epaisseur_trait
+                        myfigure.objets(close_objects.objets(1).order).epaisseur_trait = MDIParent1.epaisseur_trait
 
                     End If
 
@@ -318,9 +310,7 @@ Partial Public Class Form1
                         End With
 
                     Else
-                        Dim oobj As Integer
-                        oobj = close_objects.objets(1).order
-                        myfigure.objets(oobj).couleur_trait = MDIParent1.couleur_trait
+                        myfigure.objets(close_objects.objets(1).order).couleur_trait = MDIParent1.couleur_trait
 
                     End If
 

@@ -378,10 +378,9 @@ Partial Public Class Form1
                         If WhatMessage = "ThisPoint" Then ' Cas d'un point , prendre point 
                             point_courant = close_points.points(1)
                         ElseIf WhatMessage = "ThisObject" Then
-                            ' Passing a value declared As Object relies on late binding, so this
-                            ' compiles only with Option Strict Off.
-                            Dim o As Object = close_objects.objets(1)
-                            point_courant = Nearest_Point(o, point_courant)
+                            ' Passing a Collection item, typed As Object, relies on late binding, so
+                            ' this compiles only with Option Strict Off.
+                            point_courant = Nearest_Point(close_objects.objets(1), point_courant)
                         ElseIf WhatMessage = "ThisIntersection" Then
                             point_courant = objet_s_courant.objets(3)
                         End If
@@ -394,8 +393,7 @@ Partial Public Class Form1
                         If WhatMessage = "ThisPoint" Then ' Cas d'un point , prendre point 
                             point_courant_0 = close_points.points(1)
                         ElseIf WhatMessage = "ThisObject" Then
-                            Dim o As Object = close_objects.objets(1)
-                            point_courant_0 = Nearest_Point(o, point_courant_0)
+                            point_courant_0 = Nearest_Point(close_objects.objets(1), point_courant_0)
                         ElseIf WhatMessage = "ThisIntersection" Then
                             point_courant_0 = objet_s_courant.objets(3)
                         End If
@@ -424,8 +422,7 @@ Partial Public Class Form1
                         If WhatMessage = "ThisPoint" Then ' Cas d'un point , prendre point 
                             point_courant = close_points.points(1)
                         ElseIf WhatMessage = "ThisObject" Then
-                            Dim o As Object = close_objects.objets(1)
-                            point_courant = Nearest_Point(o, point_courant)
+                            point_courant = Nearest_Point(close_objects.objets(1), point_courant)
                         Else
                             point_courant = objet_s_courant.objets(3)
                         End If
@@ -438,8 +435,7 @@ Partial Public Class Form1
                         If WhatMessage = "ThisPoint" Then ' Cas d'un point , prendre point 
                             point_courant_0 = close_points.points(1)
                         ElseIf WhatMessage = "ThisObject" Then
-                            Dim o As Object = close_objects.objets(1)
-                            point_courant_0 = Nearest_Point(o, point_courant_0)
+                            point_courant_0 = Nearest_Point(close_objects.objets(1), point_courant_0)
                         Else
                             point_courant_0 = objet_s_courant.objets(3)
                         End If
