@@ -213,8 +213,8 @@ Partial Public Class Form1
 
                                 myfigure.etiquettes.Item(i).order = myfigure.etiquettes.Item(i).order - 1
 
-                                etiquettes_0.Add(myfigure.etiquettes(i + 0))
-                                etiquettes_f.Add(etiquettes(i + 0))
+                                etiquettes_0.Add(myfigure.etiquettes(i))
+                                etiquettes_f.Add(etiquettes(i))
 
                                 ' Entries after the deleted one have moved down one place, so the
                                 ' copy just added sits at i - 1, not i.
