@@ -412,7 +412,7 @@ Partial Public Class Form1
                 End If
             Next
         Next
-        Dim iterations As Integer
+        Dim n_points_flagged As Integer
         Dim point_a_deplacer As Point_Figure
         ' Dependants are recomputed over the whole figure in index order. Repeating the pass lets
         ' a point that depends on a later-indexed point catch up.
@@ -461,13 +461,13 @@ Partial Public Class Form1
                     End If
                 End If
             Next
-            iterations = 0
+            n_points_flagged = 0
             For i4 = 1 To myfigure.points.Count
-                If myfigure.points(i4).moved = True Then iterations = iterations + 1
+                If myfigure.points(i4).moved = True Then n_points_flagged = n_points_flagged + 1
             Next
             ' The loop ends only when the number of points flagged as moved is no more than
             ' n_points_moved. The flags are then cleared so the next drag starts with none set.
-            If iterations <= n_points_moved Then
+            If n_points_flagged <= n_points_moved Then
                 test = False
                 For i4 = 1 To myfigure.points.Count
                     myfigure.points(i4).moved = False

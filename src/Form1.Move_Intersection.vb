@@ -15,7 +15,7 @@ Partial Public Class Form1
         Dim p As Point_Figure
         Dim P1, P2 As Objet
         Dim u, uu As Double
-        Dim i1, i2, p1d, p2d, p1f, p2f, pi As Point_Figure
+        Dim i1, i2, p1d, p2d, p1f, p2f, p_X1 As Point_Figure
         Dim d, d1, d2, d3, b, bb, R, det, X1, X2 As Double
         Dim ord, k2, k1 As Integer
         Dim objett As Objet
@@ -93,12 +93,12 @@ Partial Public Class Form1
                     bb = Sqrt(bb)
                     X1 = (d - bb) / d2
                     X2 = (d + bb) / d2
-                    pi = Param(i1, X1, New Vecteur(i1, i2))
+                    p_X1 = Param(i1, X1, New Vecteur(i1, i2))
                     pr = Param(i1, X2, New Vecteur(i1, i2))
                     ' Keeping the root nearest the previous position stops the point from jumping
                     ' to the other intersection while the figure is dragged.
-                    If Distance(pi, pF) < Distance(pr, pF) Then
-                        p = pi
+                    If Distance(p_X1, pF) < Distance(pr, pF) Then
+                        p = p_X1
                         R = X1
                     Else
                         p = pr
@@ -138,10 +138,10 @@ Partial Public Class Form1
                     bb = Sqrt(bb)
                     X1 = (d - bb) / d2
                     X2 = (d + bb) / d2
-                    pi = Param(i1, X1, New Vecteur(i1, i2))
+                    p_X1 = Param(i1, X1, New Vecteur(i1, i2))
                     pr = Param(i1, X2, New Vecteur(i1, i2))
-                    If Distance(pi, pF) < Distance(pr, pF) Then
-                        p = pi
+                    If Distance(p_X1, pF) < Distance(pr, pF) Then
+                        p = p_X1
                         R = X1
                     Else
                         p = pr

@@ -227,7 +227,7 @@ Partial Public Class Form1
                         Case "translation", "sym_d"
                             previous_translation = myfigure.points(p.o.transform.objets(2).order)
                             previous_point_debut = myfigure.points(p.o.transform.objets(1).point_debut)
-                            Dim prevous_point_point_debut_plus_1 As Point_Figure = myfigure.points(p.o.transform.objets(1).point_debut + 1)
+                            Dim previous_point_debut_plus_1 As Point_Figure = myfigure.points(p.o.transform.objets(1).point_debut + 1)
                             myfigure.points(k).old_xx = myfigure.points(k).xx
                             myfigure.points(k).old_yy = myfigure.points(k).yy
 
@@ -235,15 +235,15 @@ Partial Public Class Form1
                                 Case "translation"
                                     ' Translation by the vector from point_debut to point_debut +
                                     ' 1: a vector from (0,0) to (2,1) takes S (5,5) to (7,6).
-                                    myfigure.points(k).xx = previous_translation.xx + prevous_point_point_debut_plus_1.xx - previous_point_debut.xx
-                                    myfigure.points(k).yy = previous_translation.yy + prevous_point_point_debut_plus_1.yy - previous_point_debut.yy
+                                    myfigure.points(k).xx = previous_translation.xx + previous_point_debut_plus_1.xx - previous_point_debut.xx
+                                    myfigure.points(k).yy = previous_translation.yy + previous_point_debut_plus_1.yy - previous_point_debut.yy
 
                                 Case "sym_d"
                                     Dim v_F_A As New Vecteur(previous_point_debut, previous_translation)
-                                    Dim v_F_B As New Vecteur(previous_point_debut, prevous_point_point_debut_plus_1)
+                                    Dim v_F_B As New Vecteur(previous_point_debut, previous_point_debut_plus_1)
 
                                     Dim Previous_point_H_P As New Point_Figure
-                                    Dim longueur_F_B = Distance(previous_point_debut, prevous_point_point_debut_plus_1)
+                                    Dim longueur_F_B = Distance(previous_point_debut, previous_point_debut_plus_1)
                                     Dim scal_F_A_F_B As Double
                                     ' With F and B at the same place there is no line, so the
                                     ' point keeps its position and the test below marks it
@@ -255,8 +255,8 @@ Partial Public Class Form1
                                         ' = (1,0) and image (1,-3).
                                         scal_F_A_F_B = Scalaire(v_F_A, v_F_B) / longueur_F_B
 
-                                        Previous_point_H_P.xx = previous_point_debut.xx + (prevous_point_point_debut_plus_1.xx - previous_point_debut.xx) * scal_F_A_F_B / longueur_F_B
-                                        Previous_point_H_P.yy = previous_point_debut.yy + (prevous_point_point_debut_plus_1.yy - previous_point_debut.yy) * scal_F_A_F_B / longueur_F_B
+                                        Previous_point_H_P.xx = previous_point_debut.xx + (previous_point_debut_plus_1.xx - previous_point_debut.xx) * scal_F_A_F_B / longueur_F_B
+                                        Previous_point_H_P.yy = previous_point_debut.yy + (previous_point_debut_plus_1.yy - previous_point_debut.yy) * scal_F_A_F_B / longueur_F_B
 
                                         myfigure.points(k).xx = 2 * Previous_point_H_P.xx - previous_translation.xx
                                         myfigure.points(k).yy = 2 * Previous_point_H_P.yy - previous_translation.yy
