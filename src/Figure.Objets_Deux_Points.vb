@@ -26,8 +26,8 @@ Partial Public Class Figure
                 Dim obj As Objet
                 Dim i As Integer
                 b = True
-                Dim a As New Point_Figure
-                Dim c As New Point_Figure
+                Dim a As Point_Figure
+                Dim c As Point_Figure
                 If s = "segment" Or s = "droite" Or s = "mesure_de_distance" Or s = "unite" Then
                     For i = 1 To objets.Count
                         obj = objets.Item(i)
@@ -92,7 +92,7 @@ Partial Public Class Figure
                 Dim pt, point2, point3, point4, point5 As Point_Figure
                 Dim b As Boolean
 
-                Dim point_a, point_b As New Point_Figure
+                Dim point_a, point_b As Point_Figure
                 point_a = point_1
 
                 point_b = point_2
@@ -179,9 +179,10 @@ Partial Public Class Figure
             Case "mediatrice"
                 Dim obj As Objet
                 Dim i, n, n2, x As Integer 'n compteur de boucle; n2: order de pointDeConstruction; 14/3/07
-                Dim point_a, point_b, point_retour As New Point_Figure
+                Dim point_a, point_b, point_retour As Point_Figure
                 Dim pt, point2, point3, point4, point5 As Point_Figure
-                Dim pointDeConstruction, new_pointDeConstruction As New Point_Figure
+                Dim pointDeConstruction As Point_Figure
+                Dim new_pointDeConstruction As New Point_Figure
                 Dim objet_milieu As Objet
                 Dim b As Boolean
 

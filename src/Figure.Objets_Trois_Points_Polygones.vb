@@ -494,8 +494,8 @@ Partial Public Class Figure
                             ByVal pS As Point_Figure_S,
                             Optional ByVal p0 As Point_Figure = Nothing)
 
-        Dim pt_courant1 As New Point_Figure
-        Dim pt_courant2 As New Point_Figure
+        Dim pt_courant1 As Point_Figure
+        Dim pt_courant2 As Point_Figure
         Select Case s
             Case "polygone_r"
                 ' pS needs at least two points. With one point, n is 0 and the closing index Count

@@ -134,12 +134,11 @@ Partial Public Class Figure
 		Dim i As Integer
         Dim t1, t As Objet
         Dim p1, p2, p4, p5 As Point_Figure
-        Dim t2 As New Objet
-        Dim p3 As New Point_Figure
+        Dim t2 As Objet
+        Dim p3 As Point_Figure
         Dim t3 As Objet_S
 		Dim flag As Boolean
 		
-		t1 = New Objet
 		p5 = New Point_Figure
 		t3 = New Objet_S
 		flag = True

@@ -164,15 +164,15 @@ Partial Public Class Figure
         Dim pi As Objet
 
         'Préparation des éléments de l'objet courant (q')
-        Dim objet_q_p As New Objet
+        Dim objet_q_p As Objet
         Dim b1 As Boolean = True
         Dim b2 As Boolean = True
         Dim pi_ As New Point_Figure(p)
 
-        Dim q_ As New Point_Figure
-        Dim p_objet As New Objet
+        Dim q_ As Point_Figure
+        Dim p_objet As Objet
         Dim pi_po As New Objet_S
-        Dim pi_pp As New Point_Figure
+        Dim pi_pp As Point_Figure
 
         'Vérification que l'image de q par p n'existe pas déjà
         For i = 1 To objets.Count

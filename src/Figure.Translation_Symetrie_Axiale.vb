@@ -5,7 +5,7 @@ Partial Public Class Figure
 
     Public Sub Add_Translation(ByVal n As Integer, ByVal vecteur As Integer)
         Dim a As Objet
-        Dim objet As Objet = New Objet
+        Dim objet As Objet
         a = New Objet
 
         Dim check As Boolean
