@@ -7,7 +7,7 @@ Partial Public Class Figure
     ''' such circle exists.
     ''' </summary>
     Public Function Get_Circle_Center(ByVal p1 As Point_Figure, ByVal p2 As Point_Figure, ByVal p3 As Point_Figure) As Point_Figure
-        Dim a, b, c, d As Double
+        Dim a, b, c As Double
         Get_Circle_Center = New Point_Figure
         ' a is the cross product of the two side vectors; it is zero when they are parallel, i.e.
         ' the points are collinear or two coincide.
@@ -41,7 +41,7 @@ Partial Public Class Figure
     Public Function get_quatrieme_point(ByVal s As String, ByVal p1 As Point_Figure, ByVal p2 As Point_Figure, ByVal p3 As Point_Figure) As Point_Figure
         get_quatrieme_point = New Point_Figure
         get_quatrieme_point.construction = True
-        Dim temp, t1, t2, t3 As Double
+        Dim temp, t1, t2 As Double
 
         Select Case s
             Case "parallele"

@@ -284,9 +284,8 @@ Partial Public Class Figure
                             ' The fourth point is derived from the selected line's first two
                             ' points, so the result follows that line rather than point_2 and
                             ' point_3.
-                            Dim point_image As New Point_Figure(get_quatrieme_point("parallele", point_parallele_1, _
+                            Dim point_parallele_3 As New Point_Figure(get_quatrieme_point("parallele", point_parallele_1, _
                                                                                     point_courant_0, point_courant_1))
-                            Dim point_parallele_3 As New Point_Figure(point_image)
                             point_parallele_3.construction = True
                             point_courant_4.construction = True
                             point_courant_2.construction = True
@@ -326,9 +325,8 @@ Partial Public Class Figure
                         Else
                             ' With no selected line, the parallel is built directly from point_2
                             ' and point_3.
-                            Dim point_image As New Point_Figure(get_quatrieme_point("parallele", point_parallele_1, _
+                            Dim point_parallele_3 As New Point_Figure(get_quatrieme_point("parallele", point_parallele_1, _
                                                                                     point_parallele_4, point_parallele_2))
-                            Dim point_parallele_3 As New Point_Figure(point_image)
                             point_parallele_3.construction = True
                             point_parallele_4.construction = True
                             point_parallele_2.construction = True
@@ -412,8 +410,6 @@ Partial Public Class Figure
                             MDIParent1.objet_courant_F.type = "parallele" Then
 
                             point_courant_0 = CType(Me.points.Item(MDIParent1.objet_courant_F.point_debut), Point_Figure)
-                            Dim point_courant_1 As Point_Figure
-                            point_courant_1 = CType(Me.points.Item(MDIParent1.objet_courant_F.point_debut + 1), Point_Figure)
                             point_courant_4 = CType(Me.points.Item(MDIParent1.objet_courant_F.point_debut + 2), Point_Figure)
                             point_courant_2 = CType(Me.points.Item(MDIParent1.objet_courant_F.point_debut + 3), Point_Figure)
                             point_courant_4 = New Point_Figure(point_courant_4)

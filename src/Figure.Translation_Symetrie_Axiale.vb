@@ -4,12 +4,9 @@ Imports System.Math
 Partial Public Class Figure
 
     Public Sub Add_Translation(ByVal n As Integer, ByVal vecteur As Integer)
-        Dim a As Objet
         Dim objet As Objet
-        a = New Objet
 
         Dim check As Boolean
-        Dim duplic As New Objet
 
         ' No image is made when check_duplicate returns False or when n is outside
         ' 1..objets.Count.
