@@ -136,11 +136,11 @@ Partial Public Class Figure
         Dim p1, p2, p4, p5 As Point_Figure
         Dim t2 As Objet
         Dim p3 As Point_Figure
-        Dim t3 As Objet_S
+        Dim t_S As Objet_S
 		Dim flag As Boolean
 		
 		p5 = New Point_Figure
-		t3 = New Objet_S
+		t_S = New Objet_S
 		flag = True
 		
 		
@@ -179,7 +179,7 @@ Partial Public Class Figure
                 p2 = New Point_Figure(p2)
                 
                 t.type = "translation"
-                t3.Add_Objet(t)
+                t_S.Add_Objet(t)
 				
 				' A point not yet in the figure is added first; the newest point then becomes the
 				' source.
@@ -192,7 +192,7 @@ Partial Public Class Figure
                 End If
                 
                 p4 = New Point_Figure(p4)
-                t3.Add_Objet(p4)
+                t_S.Add_Objet(p4)
                 
                 ' Image = source + (p2 - p1); e.g. source (1,2), vector (0,0)->(3,1) gives (4,3).
                 p5.xx = p4.xx + p2.xx - p1.xx
@@ -205,7 +205,7 @@ Partial Public Class Figure
                 
 				' The new point is taken to be the last objet, and its transform records the
 				' vector and the source for the duplicate check.
-				objets.Item(objets.Count).transform = t3
+				objets.Item(objets.Count).transform = t_S
 				appliquer_attributs_objet()
 				
 			End If

@@ -120,7 +120,7 @@ Partial Public Class Figure
         Dim p_s As Point_Figure
         Dim p_h As New Point_Figure
         Dim p_1 As New Point_Figure(p)
-        Dim O6_S As New Objet_S
+        Dim t_S As New Objet_S
 
         If etiquettes(param).type = "nombre" And (q.order <= 0 Or p.order <= 0 Or (q.order > 0 And p.order > 0 And (q.order <> p.order Or s <> ""))) Then
             nb_t = etiquettes(param).nombre
@@ -166,7 +166,7 @@ Partial Public Class Figure
             End If
             o_s.type = "homothetie"
             ' The transform holds the centre objet, the source point and the label, in that order.
-            O6_S.Add_Objet(o_s)
+            t_S.Add_Objet(o_s)
 
             ' Only order -1 adds the source to the figure. Order 0 is used as given without being
             ' stored.
@@ -184,9 +184,9 @@ Partial Public Class Figure
 
             End If
 
-            O6_S.Add_Objet(p_s)
+            t_S.Add_Objet(p_s)
 
-            O6_S.Add_Objet(etiquettes(param))
+            t_S.Add_Objet(etiquettes(param))
 
             p_1 = New Point_Figure(p)
 
@@ -207,7 +207,7 @@ Partial Public Class Figure
             p_h = New Point_Figure(p_h)
             Add_Objet(p_h)
             ' The objet just added for the image carries the transform.
-            objets(objets.Count).transform = O6_S
+            objets(objets.Count).transform = t_S
             appliquer_attributs_objet()
 
         End If
@@ -418,7 +418,7 @@ Partial Public Class Figure
         Dim p_s As Point_Figure
         Dim p_r As New Point_Figure
         Dim p_1 As New Point_Figure(p)
-        Dim O6_S As New Objet_S
+        Dim t_S As New Objet_S
 
         If etiquettes(param).type = "nombre" And (q.order <= 0 Or p.order <= 0 Or (q.order > 0 And p.order > 0 And (q.order <> p.order Or s <> ""))) Then
 
@@ -464,7 +464,7 @@ Partial Public Class Figure
 
             End If
             o_s.type = "rotation"
-            O6_S.Add_Objet(o_s)
+            t_S.Add_Objet(o_s)
 
             If q.order = -1 Then
 
@@ -480,9 +480,9 @@ Partial Public Class Figure
 
             End If
 
-            O6_S.Add_Objet(p_s)
+            t_S.Add_Objet(p_s)
 
-            O6_S.Add_Objet(etiquettes(param))
+            t_S.Add_Objet(etiquettes(param))
 
             p_1 = New Point_Figure(p)
 
@@ -514,7 +514,7 @@ Partial Public Class Figure
 
             p_r = New Point_Figure(p_r)
             Add_Objet(p_r)
-            objets(objets.Count).transform = O6_S
+            objets(objets.Count).transform = t_S
             appliquer_attributs_objet()
 
         End If
