@@ -183,7 +183,7 @@ Partial Public Class Figure
                 Dim pt, point2, point3, point4, point5 As Point_Figure
                 Dim pointDeConstruction As Point_Figure
                 Dim new_pointDeConstruction As New Point_Figure
-                Dim objet_milieu As Objet
+                Dim o As Objet
                 Dim b As Boolean
 
                 point_a = point_1
@@ -198,17 +198,17 @@ Partial Public Class Figure
 
                     b = True
                     For n = 1 To objets.Count
-                        objet_milieu = objets.Item(n)
-                        If objet_milieu.type = "mediatrice" And b Then
-                            point2 = points.Item(objet_milieu.point_debut + 2)
-                            point3 = points.Item(objet_milieu.point_debut + 3)
+                        o = objets.Item(n)
+                        If o.type = "mediatrice" And b Then
+                            point2 = points.Item(o.point_debut + 2)
+                            point3 = points.Item(o.point_debut + 3)
 
                             If (point2.order = point_a.order And point3.order = point_b.order) Or _
                                 (point2.order = point_b.order And point3.order = point_a.order) Then
                                 b = False
 
                                 objets.Item(n).visible = True
-                                points.Item(objet_milieu.point_fin).visible = True
+                                points.Item(o.point_fin).visible = True
 
                             End If
                         End If
@@ -217,10 +217,10 @@ Partial Public Class Figure
                         ' A perpendicular through A and B counts as an existing bisector only when
                         ' a midpoint of A and B shares its construction point. Both objects are
                         ' then shown again.
-                        If objet_milieu.type = "perpendiculaire" And b Then
-                            point2 = points.Item(objet_milieu.point_debut) 'point de de construction perpendiculaire
-                            point3 = points.Item(objet_milieu.point_debut + 2) '1er pt endroit d'origine de la perpendiculaire
-                            point4 = points.Item(objet_milieu.point_debut + 3) '2eme pt endroit d'origine de la perpendiculaire
+                        If o.type = "perpendiculaire" And b Then
+                            point2 = points.Item(o.point_debut) 'point de de construction perpendiculaire
+                            point3 = points.Item(o.point_debut + 2) '1er pt endroit d'origine de la perpendiculaire
+                            point4 = points.Item(o.point_debut + 3) '2eme pt endroit d'origine de la perpendiculaire
                             If (point3.order = point_a.order And point4.order = point_b.order) Or _
                                 (point3.order = point_b.order And point4.order = point_a.order) Then
                                 'recherche milieu du/des 2 pt d'origine de la perpendiculaire
@@ -254,15 +254,15 @@ Partial Public Class Figure
                     If b Then 'pour le calcul du pt de construction
                         n2 = 0
                         For i = 1 To objets.Count
-                            objet_milieu = objets.Item(i)
-                            If objet_milieu.type = "milieu" And n2 = 0 Then
-                                point2 = points.Item(objet_milieu.point_debut) 'Pt de construction du milieu
-                                point3 = points.Item(objet_milieu.point_debut + 1)
+                            o = objets.Item(i)
+                            If o.type = "milieu" And n2 = 0 Then
+                                point2 = points.Item(o.point_debut) 'Pt de construction du milieu
+                                point3 = points.Item(o.point_debut + 1)
                                 If (point2.order = point_a.order And point3.order = point_b.order) Or _
                                     (point2.order = point_b.order) And point3.order = point_a.order Then
-                                    n2 = points.Item(objet_milieu.point_fin).order
+                                    n2 = points.Item(o.point_fin).order
                                     objets.Item(i).visible = True
-                                    points.Item(objet_milieu.point_fin).visible = True
+                                    points.Item(o.point_fin).visible = True
 
 
                                 End If

@@ -18,20 +18,20 @@ Partial Public Class Figure
             Select Case o.type
 
                 Case "polygone"
-                    Dim [long] As Integer
+                    Dim nb As Integer
                     Dim ff As Point_Figure
                     Dim o_s As Point_Figure_S
                     o_s = New Point_Figure_S()
                     ' The / gives a Double that is rounded to Integer here: point_debut 1 and
                     ' point_fin 8 give 4 vertices, and an odd span such as 7 gives 3.5, which
                     ' rounds to 4.
-                    [long] = (o.point_fin - o.point_debut + 1) / 2
+                    nb = (o.point_fin - o.point_debut + 1) / 2
                     Add_Sym_d(points.Item(o.point_debut), line, "figure")
                     o_s.Add_Point(points.Item(points.Count))
                     ff = points.Item(points.Count)
                     ' Vertices sit at every second index from point_debut, so only point_debut + 2
                     ' * i is reflected.
-                    For i As Integer = 1 To [long] - 1
+                    For i As Integer = 1 To nb - 1
                         Add_Sym_d(points.Item(o.point_debut + 2 * i), line, "figure")
                         o_s.Add_Point(points.Item(points.Count))
                     Next
@@ -40,21 +40,21 @@ Partial Public Class Figure
                     Add_Objet("polygone", o_s, Nothing)
 
                 Case "polygone_r"
-                    Dim [long] As Integer
+                    Dim nb As Integer
                     Dim ff As Point_Figure
                     Dim o_s As Point_Figure_S
                     Dim p As Point_Figure
                     o_s = New Point_Figure_S()
                     ' Here the span is not increased by one, because point_fin holds an extra
                     ' point that is reflected separately below.
-                    [long] = (o.point_fin - o.point_debut) / 2
+                    nb = (o.point_fin - o.point_debut) / 2
                     Add_Sym_d(points.Item(o.point_debut), line, "figure")
                     o_s.Add_Point(points.Item(points.Count))
                     ff = points.Item(points.Count)
                     ' This copy of the first image closes the outline, while the image of
                     ' point_fin goes to Add_Objet as its third argument.
                     p = New Point_Figure(ff)
-                    For i As Integer = 1 To [long] - 1
+                    For i As Integer = 1 To nb - 1
                         Add_Sym_d(points.Item(o.point_debut + 2 * i), line, "figure")
                         o_s.Add_Point(points.Item(points.Count))
                     Next
