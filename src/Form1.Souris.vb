@@ -89,11 +89,11 @@ Partial Public Class Form1
                     etiquette_courante.type = "nombre"
                     bb = True
                 ElseIf CType(t.Name(0), String) = "t" Then
-                    etiquette_courante.texte = CType(t.Text, String)
+                    etiquette_courante.texte = t.Text
                     etiquette_courante.type = "texte"
                     bb = True
                 ElseIf CType(t.Name(0), String) = "e" Then
-                    etiquette_courante.texte = CType(t.Text, String)
+                    etiquette_courante.texte = t.Text
                     etiquette_courante.type = "etiquette"
                     bb = True
                 End If
@@ -404,7 +404,7 @@ Partial Public Class Form1
         End Select
         pu = New Point(CType(p.xx - point_size_temp, Integer), CType(p.yy - point_size_temp, Integer))
         ' pd is the size here, not the far corner. Size 4 at (100, 60) gives (96, 56) 8x8.
-        pd = New Point(CType(2 * point_size_temp, Integer), CType(2 * point_size_temp, Integer))
+        pd = New Point(2 * point_size_temp, 2 * point_size_temp)
         rect = New Rectangle(pu, pd)
         ' Traced points always go to the bitmap so they persist.
         If Not sur_image And Not p.trace Then
