@@ -331,8 +331,6 @@ Partial Public Class Form1
     Public Function Nearest_Point(ByVal o As Objet, ByVal p As Point_Figure) As Point_Figure
         Dim p1, p2, pn As Point_Figure
         Dim l, sc As Double
-        p1 = New Point_Figure
-        p2 = New Point_Figure
         l = 0
         sc = 0
         Dim alpha As Double

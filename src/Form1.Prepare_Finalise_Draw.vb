@@ -150,8 +150,8 @@ Partial Public Class Form1
                     Else                             'second passage
 
                         If (MDIParent1.type_d_operation = "mesure_de_distance") Then
-                            Dim pp1 As Point_Figure = New Point_Figure 'premier point de la mesure
-                            Dim pp2 As Point_Figure = New Point_Figure 'second point de la mesure
+                            Dim pp1 As Point_Figure 'premier point de la mesure
+                            Dim pp2 As Point_Figure 'second point de la mesure
 
                             ' A nonzero order means an existing object was clicked, so its end
                             ' points are used. Otherwise the two clicked points are used.
@@ -184,8 +184,8 @@ Partial Public Class Form1
                                 Me.reinitialise_variables()
                             End If
                         ElseIf (MDIParent1.type_d_operation = "unite") Then
-                            Dim pp1 As Point_Figure = New Point_Figure 'premier point de la mesure
-                            Dim pp2 As Point_Figure = New Point_Figure 'second point de la mesure
+                            Dim pp1 As Point_Figure 'premier point de la mesure
+                            Dim pp2 As Point_Figure 'second point de la mesure
 
                             If objet_courant.order <> 0 Then
                                 pp1 = myfigure.points(objet_courant.point_debut)

@@ -160,7 +160,6 @@ Partial Public Class Form1
                         etiquettes.Item(l).controls.item(1).text = mon_angle & " " & "°"
                         etiquettes.Item(l).controls.item(0).text = mon_angle & " " & "°"
 
-                        mon_label = New Label
                         mon_label = etiquettes.Item(l).controls.item(1)
                         etiquettes.Item(l).width = mon_label.Width
                         etiquettes.Item(l).height = mon_label.Height
@@ -177,7 +176,6 @@ Partial Public Class Form1
                         etiquettes.Item(l).controls.item(1).text = ma_distance & " " & "UL"
                         etiquettes.Item(l).controls.item(0).text = ma_distance & " " & "UL"
 
-                        label_distance = New Label
                         label_distance = etiquettes.Item(l).controls.item(1)
                         etiquettes.Item(l).width = label_distance.Width
                         etiquettes.Item(l).height = label_distance.Height
@@ -189,7 +187,6 @@ Partial Public Class Form1
                         etiquettes.Item(l).controls.item(1).text = aire & " " & "UA"
                         etiquettes.Item(l).controls.item(0).text = aire & " " & "UA"
 
-                        label_aire = New Label
                         label_aire = etiquettes.Item(l).controls.item(1)
                         etiquettes.Item(l).width = label_aire.Width
                         etiquettes.Item(l).height = label_aire.Height
@@ -278,10 +275,9 @@ Partial Public Class Form1
                         Dim myrect As New Drawing.Rectangle(New Point(p.xx - blinking_size_p, p.yy - blinking_size_p), New Drawing.Size(2 * blinking_size_p, 2 * blinking_size_p))
                         myg.FillRectangle(System.Drawing.Brushes.Red, myrect)
                     Case "milieu"
-                        Dim p As New Point_Figure
                         ' For a midpoint object, the midpoint itself is stored two slots after
                         ' point_debut.
-                        p = myfigure.points.Item(a.point_debut + 2)
+                        Dim p As Point_Figure = myfigure.points.Item(a.point_debut + 2)
                         Dim myrect As New Drawing.Rectangle(New Point(p.xx - blinking_size_p, p.yy - blinking_size_p), New Drawing.Size(2 * blinking_size_p, 2 * blinking_size_p))
                         myg.FillRectangle(System.Drawing.Brushes.Red, myrect)
                     Case "segment", "vecteur", "droite", "demi_droite", "cercle", "cercle_3_points", "mediatrice", "bissectrice", "parallele", "perpendiculaire", "triangle", "polygone", "polygone_r"
@@ -304,8 +300,7 @@ Partial Public Class Form1
                         Dim myrect As New Drawing.Rectangle(New Point(p.xx - blinking_size_p, p.yy - blinking_size_p), New Drawing.Size(2 * blinking_size_p, 2 * blinking_size_p))
                         myg.FillRectangle(System.Drawing.Brushes.Blue, myrect)
                     Case "milieu"
-                        Dim p As New Point_Figure
-                        p = myfigure.points.Item(a.point_debut + 2)
+                        Dim p As Point_Figure = myfigure.points.Item(a.point_debut + 2)
                         Dim myrect As New Drawing.Rectangle(New Point(p.xx - blinking_size_p, p.yy - blinking_size_p), New Drawing.Size(2 * blinking_size_p, 2 * blinking_size_p))
                         myg.FillRectangle(System.Drawing.Brushes.Blue, myrect)
                     Case "segment", "vecteur", "droite", "demi_droite", "cercle", "cercle_3_points", "mediatrice", "bissectrice", "parallele", "perpendiculaire", "triangle", "polygone", "polygone_r"

@@ -67,8 +67,8 @@ Partial Public Class Form1
     End Sub
 
     Private Sub PictureBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.LostFocus
-        Dim p As New PictureBox
-        Dim t As New TextBox
+        Dim p As PictureBox
+        Dim t As TextBox
         Dim bb As Boolean
         Dim pp As New Point_Figure
         Dim o As Integer
