@@ -10,10 +10,9 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub Display_Label_Message(ByVal p As Point_Figure, ByVal s As String)
         Dim text As String = s
-        Dim temp_text As String = s
         ' Each case must match the whole prompt exactly, accents and the space before the question
         ' mark included.
-        Select Case temp_text
+        Select Case s
             Case "Ce point ?" : WhatMessage = "ThisPoint"
             Case "De ce point ?" : WhatMessage = "ThisPoint"
             Case "Par ce point ?" : WhatMessage = "ThisPoint"

@@ -283,7 +283,6 @@ Partial Public Class Form1
             Case "draw_polygone"
                 Dim point_a_rajouter As Point_Figure = New Point_Figure(SecondPoint)
                 Dim premier_point As Point_Figure = points_polygone.points(1) 'le premier point dans l'ensemble du polygone est le double clic
-                Dim num_point_p As Integer = points_polygone.points.Count 'le nombre de points dans l'objet du polygone (alors qu'il est en vue incrémentale et non synchronisé avec les points du polygone)
 
                 ' Vertices keep being added while WhatMessage is empty. A non-empty WhatMessage
                 ' ends the polygon.

@@ -272,18 +272,16 @@ Partial Public Class Form1
                     If .type = "point" And .transform.objets.Count = 2 Then
                       Select Case .transform.objets.Item(1).type
                         Case "sym_p", "homothetie", "rotation"
-                          Dim p1, p2 As Point_Figure
+                          Dim p1 As Point_Figure
                           p1 = myfigure.points.Item(.transform.objets.Item(1).point_debut)
-                          p2 = .transform.objets.Item(2)
                           If p1.order >= l Then
                             myfigure.objets.Item(n).transform.objets.Item(1).point_debut = myfigure.objets.Item(n).transform.objets.Item(1).point_debut - 1
                             myfigure.objets.Item(n).transform.objets.Item(1).point_fin = myfigure.objets.Item(n).transform.objets.Item(1).point_fin - 1
                           End If
                         Case "sym_d", "translation"
-                          Dim p1, p2, p3 As Point_Figure
+                          Dim p1, p2 As Point_Figure
                           p1 = myfigure.points.Item(.transform.objets.Item(1).point_debut)
                           p2 = myfigure.points.Item(.transform.objets.Item(1).point_fin)
-                          p3 = .transform.objets.Item(2)
                           If p1.order >= l Or p2.order >= l Then
                             myfigure.objets.Item(n).transform.objets.Item(1).point_debut = myfigure.objets.Item(n).transform.objets.Item(1).point_debut - 1
                             myfigure.objets.Item(n).transform.objets.Item(1).point_fin = myfigure.objets.Item(n).transform.objets.Item(1).point_fin - 1
