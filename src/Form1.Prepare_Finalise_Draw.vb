@@ -258,7 +258,7 @@ Partial Public Class Form1
                         ' This is the angle at point_courant between the rays to point_courant_0
                         ' and point_courant_2, turned into degrees. A difference of pi/2 radians
                         ' gives 90.
-                        MDIParent1.contenu_etiquette = Math.Abs(modulo_2_pi(angle(point_courant, point_courant_2) - angle(point_courant, point_courant_0))) * 180 / 3.141592653589793
+                        MDIParent1.contenu_etiquette = Math.Abs(modulo_2_pi(angle(point_courant, point_courant_2) - angle(point_courant, point_courant_0))) * 180 / Math.PI
                         'on modifie ici le point d'insertion de l'etiquette cachée mais liée au dernier point de la mesure d'angle
                         point_courant_2 = New Point_Figure(point_courant_2)
                         ' The label moves two thirds of the way from the vertex toward the last
