@@ -22,24 +22,24 @@ Partial Public Class Form1
 
 		' All three hover messages fill the labels the same way, from close_objects.
 		If WhatMessage = "WhatObject" Or WhatMessage = "WhatSegment" Or WhatMessage = "WhatLine" Then
-			Dim test As Boolean
-			test = True
+			Dim own_type As Boolean
+			own_type = True
 			' For these style, visibility and area operations, labels show the parent figure's
 			' kind when there is one. The user then picks the whole figure the change applies to
 			' rather than one of its parts.
 			If MDIParent1.type_d_operation = "appliquer_type_trait" Or MDIParent1.type_d_operation = "appliquer_epaisseur_trait" _
-			Or MDIParent1.type_d_operation = "appliquer_couleur_trait" Or MDIParent1.type_d_operation = "appliquer_couleur_remplissage" Or MDIParent1.type_d_operation = "cacher_montrer" Or MDIParent1.type_d_operation = "mesure_d_aire" Then test = False
+			Or MDIParent1.type_d_operation = "appliquer_couleur_trait" Or MDIParent1.type_d_operation = "appliquer_couleur_remplissage" Or MDIParent1.type_d_operation = "cacher_montrer" Or MDIParent1.type_d_operation = "mesure_d_aire" Then own_type = False
 			' Only counts 2 to 6 are handled, and the first entry is at index 1. Any other count
 			' assigns no label text and leaves the labels as the new panel creates them.
 			If close_objects.objets.Count = 2 Then
 				' Falls back to the object's own type when the operation is not one of those
 				' above, or when no parent type is set.
-				If Not test And close_objects.objets(1).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(1).type_parent <> Nothing Then
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type_parent)
 				Else
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type)
 				End If
-				If Not test And close_objects.objets(2).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(2).type_parent <> Nothing Then
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type_parent)
 				Else
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type)
@@ -51,17 +51,17 @@ Partial Public Class Form1
 				mypannelobject.Label5.Visible = False
 				mypannelobject.Label6.Visible = False
 			ElseIf close_objects.objets.Count = 3 Then
-				If Not test And close_objects.objets(1).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(1).type_parent <> Nothing Then
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type_parent)
 				Else
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type)
 				End If
-				If Not test And close_objects.objets(2).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(2).type_parent <> Nothing Then
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type_parent)
 				Else
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type)
 				End If
-				If Not test And close_objects.objets(3).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(3).type_parent <> Nothing Then
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type_parent)
 				Else
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type)
@@ -70,22 +70,22 @@ Partial Public Class Form1
 				mypannelobject.Label5.Visible = False
 				mypannelobject.Label6.Visible = False
 			ElseIf close_objects.objets.Count = 4 Then
-				If Not test And close_objects.objets(1).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(1).type_parent <> Nothing Then
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type_parent)
 				Else
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type)
 				End If
-				If Not test And close_objects.objets(2).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(2).type_parent <> Nothing Then
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type_parent)
 				Else
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type)
 				End If
-				If Not test And close_objects.objets(3).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(3).type_parent <> Nothing Then
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type_parent)
 				Else
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type)
 				End If
-				If Not test And close_objects.objets(4).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(4).type_parent <> Nothing Then
 					mypannelobject.Label4.Text = Get_Label_Text(close_objects.objets(4).type_parent)
 				Else
 					mypannelobject.Label4.Text = Get_Label_Text(close_objects.objets(4).type)
@@ -93,27 +93,27 @@ Partial Public Class Form1
 				mypannelobject.Label5.Visible = False
 				mypannelobject.Label6.Visible = False
 			ElseIf close_objects.objets.Count = 5 Then
-				If Not test And close_objects.objets(1).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(1).type_parent <> Nothing Then
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type_parent)
 				Else
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type)
 				End If
-				If Not test And close_objects.objets(2).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(2).type_parent <> Nothing Then
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type_parent)
 				Else
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type)
 				End If
-				If Not test And close_objects.objets(3).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(3).type_parent <> Nothing Then
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type_parent)
 				Else
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type)
 				End If
-				If Not test And close_objects.objets(4).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(4).type_parent <> Nothing Then
 					mypannelobject.Label4.Text = Get_Label_Text(close_objects.objets(4).type_parent)
 				Else
 					mypannelobject.Label4.Text = Get_Label_Text(close_objects.objets(4).type)
 				End If
-				If Not test And close_objects.objets(5).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(5).type_parent <> Nothing Then
 					mypannelobject.Label5.Text = Get_Label_Text(close_objects.objets(5).type_parent)
 				Else
 					mypannelobject.Label5.Text = Get_Label_Text(close_objects.objets(5).type)
@@ -121,32 +121,32 @@ Partial Public Class Form1
 				mypannelobject.Label6.Visible = False
 			ElseIf close_objects.objets.Count = 6 Then
 				' With six candidates every label is used, so none is hidden.
-				If Not test And close_objects.objets(1).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(1).type_parent <> Nothing Then
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type_parent)
 				Else
 					mypannelobject.Label1.Text = Get_Label_Text(close_objects.objets(1).type)
 				End If
-				If Not test And close_objects.objets(2).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(2).type_parent <> Nothing Then
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type_parent)
 				Else
 					mypannelobject.Label2.Text = Get_Label_Text(close_objects.objets(2).type)
 				End If
-				If Not test And close_objects.objets(3).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(3).type_parent <> Nothing Then
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type_parent)
 				Else
 					mypannelobject.Label3.Text = Get_Label_Text(close_objects.objets(3).type)
 				End If
-				If Not test And close_objects.objets(4).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(4).type_parent <> Nothing Then
 					mypannelobject.Label4.Text = Get_Label_Text(close_objects.objets(4).type_parent)
 				Else
 					mypannelobject.Label4.Text = Get_Label_Text(close_objects.objets(4).type)
 				End If
-				If Not test And close_objects.objets(5).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(5).type_parent <> Nothing Then
 					mypannelobject.Label5.Text = Get_Label_Text(close_objects.objets(5).type_parent)
 				Else
 					mypannelobject.Label5.Text = Get_Label_Text(close_objects.objets(5).type)
 				End If
-				If Not test And close_objects.objets(6).type_parent <> Nothing Then
+				If Not own_type And close_objects.objets(6).type_parent <> Nothing Then
 					mypannelobject.Label6.Text = Get_Label_Text(close_objects.objets(6).type_parent)
 				Else
 					mypannelobject.Label6.Text = Get_Label_Text(close_objects.objets(6).type)
