@@ -21,7 +21,7 @@ Partial Public Class Form1
         Dim p1, p2, p3, p4, pr As Point_Figure
         Dim p_inter1, p_inter2 As Point_Figure
         Dim u1, u2 As Double
-        Dim modulp As Integer
+        Dim k As Integer
         new_s_os_intercept = New Objet_S_S
         For i = 1 To o.objets.Count
             obj1 = CType(o.objets(i), Objet)
@@ -305,11 +305,11 @@ Partial Public Class Form1
                                 intersect = False
                             End If
                         ElseIf Me.HaveFirstPoint And Me.points_polygone.points.Count > 2 Then
-                            For modulp = 2 To Me.points_polygone.points.Count
-                                If pr.xx = Me.points_polygone.points(modulp).xx And pr.yy = Me.points_polygone.points(modulp).yy Then
+                            For k = 2 To Me.points_polygone.points.Count
+                                If pr.xx = Me.points_polygone.points(k).xx And pr.yy = Me.points_polygone.points(k).yy Then
                                     intersect = False
                                 End If
-                            Next modulp
+                            Next k
                         End If
                 End Select
 
