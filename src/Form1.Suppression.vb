@@ -522,11 +522,11 @@ Partial Public Class Form1
         If .type = "point" Then
           For l = k - 1 To 1 Step -1
             'find objet "point" same as object k but
-            Dim o_k As Objet
-            o_k = myfigure.objets.Item(l)
-            Dim p_k As Point_Figure
-            p_k = myfigure.points.Item(o_k.point_debut)
-            If o_k.type = "point" And p_k.order = c1.order Then
+            Dim o_l As Objet
+            o_l = myfigure.objets.Item(l)
+            Dim p_l As Point_Figure
+            p_l = myfigure.points.Item(o_l.point_debut)
+            If o_l.type = "point" And p_l.order = c1.order Then
               Dim tampon_objet As New Objet_S
               delete_label_aire_distance(k)
               For j = k + 1 To myfigure.objets.Count
