@@ -5,7 +5,7 @@ Partial Public Class Form1
 
     'essaie de forme geometrique
 
-    Public Sub mose_move_draw_sym_p()
+    Public Sub mouse_move_draw_sym_p()
 
         'déterminer les élements proches
 

@@ -7,7 +7,7 @@ Partial Public Class Form1
     ''' the label editors once, then clears the cancel flag so the restore does not repeat on later
     ''' moves.
     ''' </summary>
-    Public Sub mose_move_draw_n_t_e()
+    Public Sub mouse_move_draw_n_t_e()
         If MDIParent1.operation_cancelled Then
             ' etiquettes is a 1-based Collection. Each item must hold at least two controls,
             ' because index 0 and index 1 are both read.
@@ -79,7 +79,7 @@ Partial Public Class Form1
     ''' Runs on each mouse move during homothety or rotation. The steps are the first point, then
     ''' the second point, then the ratio or angle.
     ''' </summary>
-    Public Sub mose_move_draw_h_r()
+    Public Sub mouse_move_draw_h_r()
         ' cette procédure est appelée lorsque l'utilisateur survole la figure avec la 
         ' sourie
 
@@ -250,7 +250,7 @@ Partial Public Class Form1
     ''' si symétrie centrale : le deuxième point est cherché sur un vecteur
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub mose_move_draw_sym_d_t()
+    Public Sub mouse_move_draw_sym_d_t()
         ' Cette procédure est appelée à chaque mouvement de souris pendant l' opération
         ' de manière à procurer un maximum d' informations à l' utilisateur et éviter qu' il ne choississe
         ' un point et qu' il n' en soit pas satisfait.

@@ -295,19 +295,19 @@ Partial Public Class Form1
             Case "draw_nombre", "draw_texte", "draw_etiquette"
                 point_courant = New Point_Figure(e.Location)
                 point_souris = e.Location
-                mose_move_draw_n_t_e()
+                mouse_move_draw_n_t_e()
 
             Case "draw_homothetie", "draw_rotation"
                 point_souris = e.Location
-                mose_move_draw_h_r()
+                mouse_move_draw_h_r()
 
             Case "draw_sym_d", "draw_translation"
                 point_souris = e.Location
-                mose_move_draw_sym_d_t()
+                mouse_move_draw_sym_d_t()
 
             Case "draw_sym_p"
                 point_souris = e.Location
-                mose_move_draw_sym_p()
+                mouse_move_draw_sym_p()
 
             Case "draw_point_libre"
                 point_courant = New Point_Figure(e.Location)
