@@ -13,10 +13,10 @@ Partial Public Class MDIParent1
 
     Private Sub SaveToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles SaveToolStripMenuItem.Click
         Dim Nom_Du_Fichier As String
-        Dim Output As New Form1
+        Dim Output As Form1
         Try
-            ' Replaces the Form1 created above. With no open figure window, Output is Nothing, the
-            ' next line throws, and the Catch shows the error message.
+            ' With no open figure window, Output is Nothing, the next line throws, and the Catch
+            ' shows the error message.
             Output = ActiveMdiChild
             Nom_Du_Fichier = Output.Text
             If Nom_Du_Fichier.Contains(":\") = True Or Nom_Du_Fichier.StartsWith("/") Then
@@ -53,7 +53,7 @@ Partial Public Class MDIParent1
         If sauver_sous.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             Dim fichier_cible As String
             fichier_cible = sauver_sous.FileName
-            Dim Output As New Form1
+            Dim Output As Form1
             Try
                 Output = ActiveMdiChild
                 ' An existing file is replaced only once the figure is written whole, so a failed

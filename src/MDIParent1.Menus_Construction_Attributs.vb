@@ -16,7 +16,7 @@ Partial Public Class MDIParent1
         type_d_operation = "cacher_montrer"
 
         Try
-            Dim feuille_active As New Form1
+            Dim feuille_active As Form1
 
             ' ActiveMdiChild is Nothing when no drawing is open, and this assignment throws
             ' InvalidCastException when the active child is not a Form1. Either way the empty
@@ -470,7 +470,7 @@ Partial Public Class MDIParent1
     ''' label, not only numbers, is returned to control 1.
     ''' </summary>
     Private Sub NombreToolStripMenuItem_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NombreToolStripMenuItem.CheckedChanged
-        Dim feuille_active As New Form1
+        Dim feuille_active As Form1
         Try
 
             feuille_active = ActiveMdiChild
@@ -498,7 +498,7 @@ Partial Public Class MDIParent1
         NombreToolStripMenuItem.Checked = True
         type_d_operation = "draw_nombre"
 
-        Dim feuille_active As New Form1
+        Dim feuille_active As Form1
         Try
 
             feuille_active = ActiveMdiChild
@@ -526,7 +526,7 @@ Partial Public Class MDIParent1
     ''' label, not only texts, is returned to control 1.
     ''' </summary>
     Private Sub TexteToolStripMenuItem_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TexteToolStripMenuItem.CheckedChanged
-        Dim feuille_active As New Form1
+        Dim feuille_active As Form1
         Try
 
             feuille_active = ActiveMdiChild
@@ -552,7 +552,7 @@ Partial Public Class MDIParent1
         TexteToolStripMenuItem.Checked = True
         type_d_operation = "draw_texte"
 
-        Dim feuille_active As New Form1
+        Dim feuille_active As Form1
         Try
 
             feuille_active = ActiveMdiChild

@@ -20,10 +20,10 @@ Partial Public Class MDIParent1
     ''' before that handler's own loop.
     ''' </summary>
     Private Sub EtiquetteToolStripMenuItem_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles EtiquetteToolStripMenuItem.CheckedChanged
-        Dim mychild As Form1 = New Form1
+        Dim mychild As Form1
         Try
-            ' The Form1 built above is replaced here. With no active child, mychild is Nothing,
-            ' the loop throws, and the empty Catch turns the handler into a no-op.
+            ' With no active child, mychild is Nothing, the loop throws, and the empty Catch
+            ' turns the handler into a no-op.
             mychild = Me.ActiveMdiChild
             Dim i As Integer
             ' Indexes run from 1 to Count, so etiquettes is read as 1-based. With no labels the
@@ -50,7 +50,7 @@ Partial Public Class MDIParent1
         ' "etiquette".
         EtiquetteToolStripMenuItem.Checked = True
         type_d_operation = "draw_etiquette"
-        Dim mychild As Form1 = New Form1
+        Dim mychild As Form1
         Try
             mychild = Me.ActiveMdiChild
             Dim i As Integer
@@ -73,7 +73,7 @@ Partial Public Class MDIParent1
     ''' exception is swallowed.
     ''' </summary>
     Private Sub construction_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles construction.Click
-        Dim mychild As Form1 = New Form1
+        Dim mychild As Form1
         Try
             mychild = Me.ActiveMdiChild
             mychild.reinitialise_variables()
@@ -82,7 +82,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub Attributs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Attributs.Click
-        Dim mychild As Form1 = New Form1
+        Dim mychild As Form1
         Try
             mychild = Me.ActiveMdiChild
             mychild.reinitialise_variables()
@@ -91,7 +91,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub Outils_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Outils.Click
-        Dim mychild As Form1 = New Form1
+        Dim mychild As Form1
         Try
             mychild = Me.ActiveMdiChild
             mychild.reinitialise_variables()
@@ -101,7 +101,7 @@ Partial Public Class MDIParent1
     End Sub
 
     Private Sub Transformation_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Transformation.Click
-        Dim mychild As Form1 = New Form1
+        Dim mychild As Form1
         Try
             mychild = Me.ActiveMdiChild
             mychild.reinitialise_variables()
@@ -142,9 +142,8 @@ Partial Public Class MDIParent1
     End Sub
 
     Public Sub save_form(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
-        Dim mychild As Form1 = New Form1
         ' The window being closed, which is not always the active child.
-        mychild = sender
+        Dim mychild As Form1 = sender
         Dim reponse As MsgBoxResult = MsgBox("Sauvegarder le(s) fichier(s) avant de fermer ?", MsgBoxStyle.YesNo, "Message GDL 1.5")
         If (reponse = MsgBoxResult.Yes And files_open >= 1) Then
             Try
@@ -239,7 +238,7 @@ Partial Public Class MDIParent1
         TraceToolStripMenuItem.Checked = False
         trace_on = False
 
-        Dim mychild As Form1 = New Form1
+        Dim mychild As Form1
         Try
             Dim i, j As Integer
             mychild = Me.ActiveMdiChild

@@ -308,8 +308,7 @@ Partial Public Class MDIParent1
                                     ' position_o is written onto that new instance, not onto the
                                     ' entry in objets.
                                     If o1 > 0 And o1 <= figure_form.myfigure.objets.count Then
-                                        Dim objet1 As New Objet
-                                        objet1 = figure_form.myfigure.objets.item(o1)
+                                        Dim objet1 As Objet = figure_form.myfigure.objets.item(o1)
                                         objet1 = New Objet(objet1)
                                         point_test.o1 = objet1
                                         point_test.o1.position = lib_longueur
