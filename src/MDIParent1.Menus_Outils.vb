@@ -147,14 +147,14 @@ Partial Public Class MDIParent1
         Dim reponse As MsgBoxResult = MsgBox("Sauvegarder le(s) fichier(s) avant de fermer ?", MsgBoxStyle.YesNo, "Message GDL 1.5")
         If (reponse = MsgBoxResult.Yes And files_open >= 1) Then
             Try
-                Dim DirName As String = mychild.Text
+                Dim Nom_Du_Fichier As String = mychild.Text
                 ' A title holding ":\" or starting with "/" is taken as the path the figure was
                 ' already saved to; any other title goes through the Save dialog.
-                If DirName.Contains(":\") Or DirName.StartsWith("/") Then
+                If Nom_Du_Fichier.Contains(":\") Or Nom_Du_Fichier.StartsWith("/") Then
                     ' The figure is written to a file beside the old one, which it replaces only
                     ' once written whole: a failure in save_figure leaves the old file in place.
-                    save_figure(DirName & "~", mychild)
-                    My.Computer.FileSystem.MoveFile(DirName & "~", DirName, True)
+                    save_figure(Nom_Du_Fichier & "~", mychild)
+                    My.Computer.FileSystem.MoveFile(Nom_Du_Fichier & "~", Nom_Du_Fichier, True)
                 Else
                     Dim saveFile1 As New SaveFileDialog
                     saveFile1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
