@@ -21,12 +21,12 @@ Partial Public Class MDIParent1
             Dim figure_form As New Form1
             figure_form.MdiParent = Me
             figure_form.Text = FileName
-            Dim lastindice As Integer = 0
+            Dim indice As Integer = 0
             Dim ordre As Integer = 0
             Dim point_debut As Integer = 0, point_fin As Integer = 0
             ' These values live outside the readers, so they carry from one record to the next and
             ' across sections.
-            Dim xx As Double = 0, yy As Double = 0, lib_longueur As Double
+            Dim xx As Double = 0, yy As Double = 0, position_o1 As Double
             Dim type As String = "", selected As Boolean = False
             Dim line As Boolean = False
             Dim type_parent As String = "", ordre_parent As Integer = 0
@@ -44,7 +44,7 @@ Partial Public Class MDIParent1
             Dim number As Double = 0
             Dim ordre_etiquette As Integer
             Dim type_transform As String = ""
-            Dim lib_indice As Integer = 0, lib_rang As Integer = 0, lib_param_transform As Integer = 0
+            Dim ordre_transform As Integer = 0, rang_transform As Integer = 0, param_transform As Integer = 0
             Dim ordre_attache As Integer
             Dim succes As Boolean = True
 
@@ -245,7 +245,7 @@ Partial Public Class MDIParent1
                                     Case "position_o"
                                         ' position_o is kept apart from the object fields and
                                         ' applied only to the point's o1.
-                                        lib_longueur = current_field
+                                        position_o1 = current_field
                                     Case "ordre_point"
                                         ' ordre is shared with the object section. Any value a
                                         ' point block does not set keeps what the previous point
@@ -311,7 +311,7 @@ Partial Public Class MDIParent1
                                         Dim objet1 As Objet = figure_form.myfigure.objets.item(o1)
                                         objet1 = New Objet(objet1)
                                         point_test.o1 = objet1
-                                        point_test.o1.position = lib_longueur
+                                        point_test.o1.position = position_o1
                                     End If
                                     If o2 > 0 And o2 <= figure_form.myfigure.objets.count Then point_test.o2 = figure_form.myfigure.objets.item(o2)
 
@@ -548,15 +548,15 @@ Partial Public Class MDIParent1
                             If counter = 2 Then
                                 Select Case first_field
                                     Case "indice"
-                                        lastindice = current_field
+                                        indice = current_field
                                     Case "type_transform"
                                         type_transform = current_field
                                     Case "ordre_transform"
-                                        lib_indice = current_field
+                                        ordre_transform = current_field
                                     Case "rang_transform"
-                                        lib_rang = current_field
+                                        rang_transform = current_field
                                     Case "param_transform"
-                                        lib_param_transform = current_field
+                                        param_transform = current_field
                                 End Select
 
                                 'création de la transformation
@@ -565,7 +565,7 @@ Partial Public Class MDIParent1
                                     ' whichever keys they were, so each record needs indice,
                                     ' type_transform, ordre_transform, rang_transform and
                                     ' param_transform exactly once.
-                                    transform = figure_form.myfigure.objets.item(lib_indice)
+                                    transform = figure_form.myfigure.objets.item(ordre_transform)
                                     transform = New Objet(transform)
                                     transform.type = type_transform
                                     ' The order of these add_objet calls fixes the layout of each
@@ -575,10 +575,10 @@ Partial Public Class MDIParent1
                                     ' etiquettes(param_transform) only for homothetie and
                                     ' rotation. The indices are counted from 1, as in the range
                                     ' tests and the label loop.
-                                    figure_form.myfigure.objets.item(lastindice).transform.add_objet(transform)
-                                    figure_form.myfigure.objets.item(lastindice).transform.add_objet(figure_form.myfigure.points.item(lib_rang))
+                                    figure_form.myfigure.objets.item(indice).transform.add_objet(transform)
+                                    figure_form.myfigure.objets.item(indice).transform.add_objet(figure_form.myfigure.points.item(rang_transform))
                                     If type_transform = "homothetie" Or type_transform = "rotation" Then
-                                        figure_form.myfigure.objets.item(lastindice).transform.add_objet(figure_form.myfigure.etiquettes.item(lib_param_transform))
+                                        figure_form.myfigure.objets.item(indice).transform.add_objet(figure_form.myfigure.etiquettes.item(param_transform))
 
                                     End If
 
