@@ -161,27 +161,27 @@ Public Class Pannel_Object
         ' An operation not listed here leaves the popup open and changes nothing.
         Select Case MDIParent1.type_d_operation
             Case "draw_sym_d", "draw_translation"
-                comk_draw_sym_d_t(i)
+                click_draw_sym_d_t(i)
             Case "draw_homothetie", "draw_rotation"
-                comk_draw_h_r(i)
+                click_draw_h_r(i)
             Case "draw_sym_p"
-                comk_draw_sym_p(i)
+                click_draw_sym_p(i)
             Case "draw_parallele", "draw_perpendiculaire"
-                comk_draw_par_per(i)
+                click_draw_par_per(i)
             Case "draw_milieu", "draw_mediatrice", "mesure_de_distance", "unite"
-                comk_draw_mil_med(i)
+                click_draw_mil_med(i)
             Case "draw_point_sur_objet"
-                comk_draw_p_o(i)
+                click_draw_p_o(i)
             Case "draw_segment", "draw_vecteur", "draw_demi_droite", "draw_droite", "draw_cercle", "draw_cercle_3_points", "draw_bissectrice", "draw_triangle", "mesure_d_angle", "draw_polygone", "draw_polygone_r"
-                comk_draw_etc(i)
+                click_draw_etc(i)
             Case "selectionner", "appliquer_type_trait", "supprimer", "appliquer_epaisseur_trait", "appliquer_couleur_trait", "trace"
-                comk_sel_app(i)
+                click_sel_app(i)
             Case "cacher_montrer"
-                comk_cach(i)
+                click_cach(i)
             Case "appliquer_couleur_remplissage"
-                comk_c_remp(i)
+                click_c_remp(i)
             Case "mesure_d_aire"
-                comk_aire(i)
+                click_aire(i)
         End Select
     End Sub
 
@@ -233,7 +233,7 @@ Public Class Pannel_Object
 
     End Sub
 
-    Private Sub comk_draw_sym_d_t(ByVal i As Integer)
+    Private Sub click_draw_sym_d_t(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -298,9 +298,9 @@ Public Class Pannel_Object
 
     ''' <summary>
     ''' Here a second pick only snaps point_courant_2 and sets HaveSecondPoint. Unlike
-    ''' comk_draw_sym_p, it does not call Finalise_Object.
+    ''' click_draw_sym_p, it does not call Finalise_Object.
     ''' </summary>
-    Private Sub comk_draw_h_r(ByVal i As Integer)
+    Private Sub click_draw_h_r(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -364,7 +364,7 @@ Public Class Pannel_Object
 
     End Sub
 
-    Private Sub comk_draw_sym_p(ByVal i As Integer)
+    Private Sub click_draw_sym_p(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -431,7 +431,7 @@ Public Class Pannel_Object
     ''' The line goes into objet_courant and the point into point_courant_0. Whichever arrives
     ''' second triggers Finalise_Object.
     ''' </summary>
-    Private Sub comk_draw_par_per(ByVal i As Integer)
+    Private Sub click_draw_par_per(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -496,7 +496,7 @@ Public Class Pannel_Object
 
     End Sub
 
-    Private Sub comk_draw_mil_med(ByVal i As Integer)
+    Private Sub click_draw_mil_med(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -661,7 +661,7 @@ Public Class Pannel_Object
     ''' A point on an object needs one pick: Nearest_Point snaps the cursor onto the object and the
     ''' point is added at once, with no first or second point state.
     ''' </summary>
-    Private Sub comk_draw_p_o(ByVal i As Integer)
+    Private Sub click_draw_p_o(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -702,7 +702,7 @@ Public Class Pannel_Object
 
     End Sub
 
-    Private Sub comk_draw_etc(ByVal i As Integer)
+    Private Sub click_draw_etc(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -897,7 +897,7 @@ Public Class Pannel_Object
     ''' A non-zero ordre_parent redirects the action to myfigure.objets(ordre_parent), so that
     ''' entry, not the listed one, is traced, selected, deleted or restyled.
     ''' </summary>
-    Private Sub comk_sel_app(ByVal i As Integer)
+    Private Sub click_sel_app(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -972,7 +972,7 @@ Public Class Pannel_Object
 
     End Sub
 
-    Private Sub comk_c_remp(ByVal i As Integer)
+    Private Sub click_c_remp(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -993,7 +993,7 @@ Public Class Pannel_Object
 
     End Sub
 
-    Private Sub comk_cach(ByVal i As Integer)
+    Private Sub click_cach(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
@@ -1059,7 +1059,7 @@ Public Class Pannel_Object
     ''' <summary>
     ''' The area is computed for the listed object as it is, with no redirect to a parent.
     ''' </summary>
-    Private Sub comk_aire(ByVal i As Integer)
+    Private Sub click_aire(ByVal i As Integer)
 
         Dim form_courante As New Form1
         form_courante = CType(Parent(), Form1)
