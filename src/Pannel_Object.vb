@@ -24,8 +24,7 @@ Public Class Pannel_Object
     ''' select_intersection are cleared.
     ''' </summary>
     Private Sub Aucun_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Aucun.MouseClick
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         form_courante.PannelObjectIsDisplayed = False
         ' Parent is read before Dispose, because disposing removes the popup from its parent's
         ' controls. The remaining lines go through the saved form_courante.
@@ -47,8 +46,7 @@ Public Class Pannel_Object
             Aucun.BorderStyle = BorderStyle.FixedSingle
         End If
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         ' Stopping the blink and refreshing erases the previous highlight. The temporary object is
         ' redrawn afterwards because Refresh clears it too.
         form_courante.Timer_Clignotant_o.Enabled = False
@@ -70,8 +68,6 @@ Public Class Pannel_Object
             Label1.BorderStyle = BorderStyle.FixedSingle
         End If
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
         Close_Object_i_Mouse_Hover(1)
 
     End Sub
@@ -86,8 +82,6 @@ Public Class Pannel_Object
             Label2.BorderStyle = BorderStyle.FixedSingle
         End If
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
         Close_Object_i_Mouse_Hover(2)
 
     End Sub
@@ -102,8 +96,6 @@ Public Class Pannel_Object
             Label3.BorderStyle = BorderStyle.FixedSingle
         End If
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
         Close_Object_i_Mouse_Hover(3)
 
     End Sub
@@ -118,8 +110,6 @@ Public Class Pannel_Object
             Label4.BorderStyle = BorderStyle.FixedSingle
         End If
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
         Close_Object_i_Mouse_Hover(4)
 
     End Sub
@@ -134,8 +124,6 @@ Public Class Pannel_Object
             Label5.BorderStyle = BorderStyle.FixedSingle
         End If
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
         Close_Object_i_Mouse_Hover(5)
 
     End Sub
@@ -150,8 +138,6 @@ Public Class Pannel_Object
             Label6.BorderStyle = BorderStyle.FixedSingle
         End If
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
         Close_Object_i_Mouse_Hover(6)
 
     End Sub
@@ -191,8 +177,7 @@ Public Class Pannel_Object
     ''' </summary>
     Private Sub Close_Object_i_Mouse_Hover(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         form_courante.Timer_Clignotant_o.Enabled = False
         form_courante.Refresh()
 
@@ -235,8 +220,7 @@ Public Class Pannel_Object
 
     Private Sub click_draw_sym_d_t(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
 
         If form_courante.WhatSelect = "Object" Or form_courante.WhatSelect = "Line" Then
             form_courante.Timer_Clignotant_o.Enabled = False
@@ -302,8 +286,7 @@ Public Class Pannel_Object
     ''' </summary>
     Private Sub click_draw_h_r(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         If form_courante.WhatSelect = "Object" Then
             form_courante.Timer_Clignotant_o.Enabled = False
             form_courante.PannelObjectIsDisplayed = False
@@ -366,8 +349,7 @@ Public Class Pannel_Object
 
     Private Sub click_draw_sym_p(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         If form_courante.WhatSelect = "Object" Then
             form_courante.Timer_Clignotant_o.Enabled = False
             form_courante.PannelObjectIsDisplayed = False
@@ -433,8 +415,7 @@ Public Class Pannel_Object
     ''' </summary>
     Private Sub click_draw_par_per(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         If form_courante.WhatSelect = "Line" Then
             form_courante.Timer_Clignotant_o.Enabled = False
             form_courante.PannelObjectIsDisplayed = False
@@ -498,8 +479,7 @@ Public Class Pannel_Object
 
     Private Sub click_draw_mil_med(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         ' Segment mode takes the candidate from close_segments and reads both endpoints from
         ' myfigure.points through point_debut and point_fin.
         If form_courante.WhatSelect = "Segment" Then
@@ -508,7 +488,7 @@ Public Class Pannel_Object
             form_courante.objet_courant = CType(form_courante.close_segments.objets(i), Objet)
 
             If MDIParent1.type_d_operation = "mesure_de_distance" Then
-                Dim P As New Point_Figure, Q As New Point_Figure
+                Dim P As Point_Figure, Q As Point_Figure
                 P = CType(form_courante.myfigure.points(form_courante.objet_courant.point_debut), Point_Figure)
                 Q = CType(form_courante.myfigure.points(form_courante.objet_courant.point_fin), Point_Figure)
                 ' When Add_Objet returns False, the measure is refused. The message says it is
@@ -528,7 +508,7 @@ Public Class Pannel_Object
                     form_courante.reinitialise_variables()
                 End If
             ElseIf MDIParent1.type_d_operation = "unite" Then
-                Dim A As New Point_Figure, B As New Point_Figure
+                Dim A As Point_Figure, B As Point_Figure
                 A = CType(form_courante.myfigure.points(form_courante.objet_courant.point_debut), Point_Figure)
                 B = CType(form_courante.myfigure.points(form_courante.objet_courant.point_fin), Point_Figure)
                 If form_courante.myfigure.Add_Objet("unite", A, B) Then
@@ -563,7 +543,7 @@ Public Class Pannel_Object
                 form_courante.PannelObjectIsDisplayed = False
                 form_courante.point_courant_2 = form_courante.Nearest_Point(form_courante.close_objects.objets(i), form_courante.point_courant_2)
                 If MDIParent1.type_d_operation = "mesure_de_distance" Then
-                    Dim P As New Point_Figure, Q As New Point_Figure
+                    Dim P As Point_Figure, Q As Point_Figure
                     P = form_courante.point_courant
                     Q = form_courante.point_courant_2
                     If form_courante.myfigure.Add_Objet("mesure_de_distance", P, Q) Then
@@ -580,7 +560,7 @@ Public Class Pannel_Object
                         form_courante.reinitialise_variables()
                     End If
                 ElseIf MDIParent1.type_d_operation = "unite" Then
-                    Dim A As New Point_Figure, B As New Point_Figure
+                    Dim A As Point_Figure, B As Point_Figure
                     A = form_courante.point_courant
                     B = form_courante.point_courant_2
                     If form_courante.myfigure.Add_Objet("unite", A, B) Then
@@ -613,7 +593,7 @@ Public Class Pannel_Object
             If form_courante.HaveFirstPoint Then
                 form_courante.point_courant_2 = CType(form_courante.objet_s_courant.objets(2 * i + 1), Point_Figure)
                 If MDIParent1.type_d_operation = "mesure_de_distance" Then
-                    Dim P As New Point_Figure, Q As New Point_Figure
+                    Dim P As Point_Figure, Q As Point_Figure
                     P = form_courante.point_courant
                     Q = form_courante.point_courant_2
                     If form_courante.myfigure.Add_Objet("mesure_de_distance", P, Q) Then
@@ -628,7 +608,7 @@ Public Class Pannel_Object
                         form_courante.reinitialise_variables()
                     End If
                 ElseIf MDIParent1.type_d_operation = "unite" Then
-                    Dim A As New Point_Figure, B As New Point_Figure
+                    Dim A As Point_Figure, B As Point_Figure
                     A = form_courante.point_courant
                     B = form_courante.point_courant_2
                     If form_courante.myfigure.Add_Objet("unite", A, B) Then
@@ -663,8 +643,7 @@ Public Class Pannel_Object
     ''' </summary>
     Private Sub click_draw_p_o(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         If form_courante.WhatSelect = "Object" Then
             form_courante.Timer_Clignotant_o.Enabled = False
             form_courante.PannelObjectIsDisplayed = False
@@ -704,8 +683,7 @@ Public Class Pannel_Object
 
     Private Sub click_draw_etc(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         If form_courante.WhatSelect = "Object" Then
             form_courante.Timer_Clignotant_o.Enabled = False
             form_courante.PannelObjectIsDisplayed = False
@@ -899,12 +877,10 @@ Public Class Pannel_Object
     ''' </summary>
     Private Sub click_sel_app(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
 
         form_courante.Timer_Clignotant_o.Enabled = False
-        Dim l_objet As New Objet
-        l_objet = CType(form_courante.close_objects.objets(i), Objet)
+        Dim l_objet As Objet = CType(form_courante.close_objects.objets(i), Objet)
 
         Select Case MDIParent1.type_d_operation
 
@@ -974,8 +950,7 @@ Public Class Pannel_Object
 
     Private Sub click_c_remp(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         Dim l_objet As Objet
         form_courante.Timer_Clignotant_o.Enabled = False
         l_objet = CType(form_courante.close_objects.objets(i), Objet)
@@ -995,8 +970,7 @@ Public Class Pannel_Object
 
     Private Sub click_cach(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         Dim index As Integer
         Dim l_objet As Objet
         form_courante.Timer_Clignotant_o.Enabled = False
@@ -1061,8 +1035,7 @@ Public Class Pannel_Object
     ''' </summary>
     Private Sub click_aire(ByVal i As Integer)
 
-        Dim form_courante As New Form1
-        form_courante = CType(Parent(), Form1)
+        Dim form_courante As Form1 = CType(Parent(), Form1)
         Dim l_objet As Objet
         form_courante.Timer_Clignotant_o.Enabled = False
         l_objet = CType(form_courante.close_objects.objets(i), Objet)
@@ -1080,7 +1053,7 @@ Public Class Pannel_Object
     ''' swallowed. Its picture box gets back the focus the panel took, so that the keys reach it.
     ''' </summary>
     Private Sub Pannel_Object_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        Dim form_courante As New Form1
+        Dim form_courante As Form1
         Try
             form_courante = CType(MDIParent1.ActiveMdiChild, Form1) ' on prend la form active et non la form qui contient le pannel
             form_courante.PictureBox1.Focus()
