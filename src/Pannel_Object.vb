@@ -187,8 +187,7 @@ Public Class Pannel_Object
             Dim l_objet As Objet
             l_objet = form_courante.close_objects.objets(i)
             If l_objet.type_parent <> "" Then
-                Dim index As Integer = l_objet.ordre_parent
-                l_objet = form_courante.myfigure.objets(index)
+                l_objet = form_courante.myfigure.objets(l_objet.ordre_parent)
             End If
             form_courante.Draw_Blinking_Object(l_objet)
         ElseIf form_courante.WhatSelect = "Intersection" Then
@@ -196,8 +195,7 @@ Public Class Pannel_Object
                 Dim l_objet As Objet
                 l_objet = form_courante.close_objects.objets(i)
                 If l_objet.type_parent <> "" Then
-                    Dim index As Integer = l_objet.ordre_parent
-                    l_objet = form_courante.myfigure.objets(index)
+                    l_objet = form_courante.myfigure.objets(l_objet.ordre_parent)
                 End If
                 form_courante.Draw_Blinking_Object(l_objet)
             Else
@@ -207,8 +205,7 @@ Public Class Pannel_Object
                 ' objets(3). objets(1) is what the first stage of the pick selects.
                 l_objet = form_courante.objet_s_courant.objets(2 * i)
                 If l_objet.type_parent <> "" Then
-                    Dim index As Integer = l_objet.ordre_parent
-                    l_objet = form_courante.myfigure.objets(index)
+                    l_objet = form_courante.myfigure.objets(l_objet.ordre_parent)
                 End If
                 form_courante.Draw_Blinking_Object(l_objet)
             End If
@@ -886,9 +883,9 @@ Public Class Pannel_Object
 
             Case "trace"
                 If l_objet.ordre_parent <> 0 Then
-                    Dim index2 As Integer = l_objet.ordre_parent
-                    form_courante.Select_Object(CType(form_courante.myfigure.objets.Item(index2), Objet))
-                    form_courante.myfigure.objets.Item(index2).trace = True
+                    Dim index As Integer = l_objet.ordre_parent
+                    form_courante.Select_Object(CType(form_courante.myfigure.objets.Item(index), Objet))
+                    form_courante.myfigure.objets.Item(index).trace = True
                 Else
                     form_courante.Select_Object(l_objet)
                     l_objet.trace = True
@@ -897,8 +894,7 @@ Public Class Pannel_Object
 
             Case "selectionner"
                 If l_objet.ordre_parent <> 0 Then
-                    Dim index2 As Integer = l_objet.ordre_parent
-                    form_courante.Select_Object(CType(form_courante.myfigure.objets.Item(index2), Objet))
+                    form_courante.Select_Object(CType(form_courante.myfigure.objets.Item(l_objet.ordre_parent), Objet))
                 Else
                     form_courante.Select_Object(l_objet)
                 End If
@@ -906,8 +902,7 @@ Public Class Pannel_Object
 
             Case "supprimer"
                 If l_objet.ordre_parent <> 0 Then
-                    Dim index2 As Integer = l_objet.ordre_parent
-                    form_courante.Select_Object(CType(form_courante.myfigure.objets.Item(index2), Objet))
+                    form_courante.Select_Object(CType(form_courante.myfigure.objets.Item(l_objet.ordre_parent), Objet))
                     form_courante.delete_objects()
                 Else
                     form_courante.Select_Object(l_objet)
@@ -917,8 +912,7 @@ Public Class Pannel_Object
 
             Case "appliquer_type_trait"
                 If l_objet.ordre_parent <> 0 Then
-                    Dim index2 As Integer = l_objet.ordre_parent
-                    form_courante.myfigure.objets.Item(index2).type_trait = MDIParent1.type_trait
+                    form_courante.myfigure.objets.Item(l_objet.ordre_parent).type_trait = MDIParent1.type_trait
                 Else
                     l_objet.type_trait = MDIParent1.type_trait
                 End If
@@ -926,8 +920,7 @@ Public Class Pannel_Object
 
             Case "appliquer_epaisseur_trait"
                 If l_objet.ordre_parent <> 0 Then
-                    Dim index2 As Integer = l_objet.ordre_parent
-                    form_courante.myfigure.objets.Item(index2).epaisseur_trait = MDIParent1.epaisseur_trait
+                    form_courante.myfigure.objets.Item(l_objet.ordre_parent).epaisseur_trait = MDIParent1.epaisseur_trait
                 Else
                     l_objet.epaisseur_trait = MDIParent1.epaisseur_trait
                 End If
@@ -935,8 +928,7 @@ Public Class Pannel_Object
 
             Case "appliquer_couleur_trait"
                 If l_objet.ordre_parent <> 0 Then
-                    Dim index2 As Integer = l_objet.ordre_parent
-                    form_courante.myfigure.objets.Item(index2).couleur_trait = MDIParent1.couleur_trait
+                    form_courante.myfigure.objets.Item(l_objet.ordre_parent).couleur_trait = MDIParent1.couleur_trait
                 Else
                     l_objet.couleur_trait = MDIParent1.couleur_trait
                 End If
