@@ -14,8 +14,7 @@ Public Class Pannel_Point
     ''' </summary>
     Private Sub Aucun_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Aucun.MouseDown
         'on supprime le Pannel_Point de la pannel1
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
+        Dim f As Form1 = CType(Me.Parent, Form1)
         f.PannelPointIsDisplayed = False
         Me.Dispose()
         ' After Dispose, only the local f is used.
@@ -34,8 +33,7 @@ Public Class Pannel_Point
             Call Me.Reset_Labels()
             Aucun.BorderStyle = BorderStyle.FixedSingle
         End If
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
+        Dim f As Form1 = CType(Me.Parent, Form1)
         ' 0 converts to False.
         f.Timer_Clignotant_p.Enabled = 0
         f.Refresh()
@@ -104,8 +102,6 @@ Public Class Pannel_Point
             Call Me.Reset_Labels()
             Point_1.BorderStyle = BorderStyle.FixedSingle
         End If
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
         ' i is the index into close_points.points, from 1 to 6.
         Call Me.Close_Point_i_Mouse_Hover(1)
     End Sub
@@ -123,8 +119,6 @@ Public Class Pannel_Point
             Call Me.Reset_Labels()
             Point_2.BorderStyle = BorderStyle.FixedSingle
         End If
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
         Call Me.Close_Point_i_Mouse_Hover(2)
     End Sub
 
@@ -141,8 +135,6 @@ Public Class Pannel_Point
             Call Me.Reset_Labels()
             Point_3.BorderStyle = BorderStyle.FixedSingle
         End If
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
         Call Me.Close_Point_i_Mouse_Hover(3)
     End Sub
 
@@ -159,8 +151,6 @@ Public Class Pannel_Point
             Call Me.Reset_Labels()
             Point_4.BorderStyle = BorderStyle.FixedSingle
         End If
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
         Call Me.Close_Point_i_Mouse_Hover(4)
     End Sub
 
@@ -177,8 +167,6 @@ Public Class Pannel_Point
             Call Me.Reset_Labels()
             Point_5.BorderStyle = BorderStyle.FixedSingle
         End If
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
         Call Me.Close_Point_i_Mouse_Hover(5)
     End Sub
 
@@ -195,8 +183,6 @@ Public Class Pannel_Point
             Call Me.Reset_Labels()
             Point_6.BorderStyle = BorderStyle.FixedSingle
         End If
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
         Call Me.Close_Point_i_Mouse_Hover(6)
     End Sub
 
@@ -223,8 +209,7 @@ Public Class Pannel_Point
 
     Private Sub Close_Point_i_Mouse_Click(ByVal i As Integer)
 
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
+        Dim f As Form1 = CType(Me.Parent, Form1)
         f.Refresh()
 
         ' f is read from Parent before Dispose. Once disposed, the panel is detached from its
@@ -232,9 +217,8 @@ Public Class Pannel_Point
         f.PannelPointIsDisplayed = False
         Me.Dispose()
 
-        Dim point_du_point_fin As New Point_Figure
-        Dim p As New Point_Figure
-        p = f.close_points.points(i)
+        Dim point_du_point_fin As Point_Figure
+        Dim p As Point_Figure = f.close_points.points(i)
         Dim objet_du_point_fin As New Objet(p)
         Dim objet_du_point_deb As New Objet(p)
         Dim du_point_fin_ai_je_trouve = False
@@ -345,10 +329,8 @@ Public Class Pannel_Point
                     With MDIParent1.type_d_operation
                         Select Case .ToString
                             Case "mesure_de_distance"
-                                Dim p_1 As New Point_Figure
-                                Dim p_2 As New Point_Figure
-                                p_1 = f.point_courant
-                                p_2 = f.point_courant_2
+                                Dim p_1 As Point_Figure = f.point_courant
+                                Dim p_2 As Point_Figure = f.point_courant_2
                                 ' When Add_Objet returns False, the pending picks are cleared
                                 ' instead of finalised.
                                 If f.myfigure.Add_Objet("mesure_de_distance", p_1, p_2) Then
@@ -367,10 +349,8 @@ Public Class Pannel_Point
                                     f.reinitialise_variables()
                                 End If
                             Case "unite"
-                                Dim p_1 As New Point_Figure
-                                Dim p_2 As New Point_Figure
-                                p_1 = f.point_courant
-                                p_2 = f.point_courant_2
+                                Dim p_1 As Point_Figure = f.point_courant
+                                Dim p_2 As Point_Figure = f.point_courant_2
                                 If f.myfigure.Add_Objet("unite", p_1, p_2) Then
                                     f.unite_de_longueur = f.Distance(p_1, p_2)
                                     MsgBox("Nouvelle unité de longueur fixée")
@@ -479,8 +459,7 @@ Public Class Pannel_Point
                 End If
 
             Case "selectionner"
-                Dim point_a_selectionner As New Point_Figure
-                point_a_selectionner = f.close_points.points(i)
+                Dim point_a_selectionner As Point_Figure = f.close_points.points(i)
                 f.Select_Object(New Objet(point_a_selectionner))
 
             Case "supprimer"
@@ -506,9 +485,7 @@ Public Class Pannel_Point
                 f.Redraw_Figure(True, "", False)
 
             Case "appliquer_type_trait"
-                Dim point_a_selectionner As New Point_Figure
-                point_a_selectionner = f.close_points.points(i)
-                Dim objet_a_changer As New Objet(point_a_selectionner)
+                Dim point_a_selectionner As Point_Figure = f.close_points.points(i)
                 Dim j As Integer = point_a_selectionner.order
                 ' Same chaining as trace: a matching point's index becomes the order looked for
                 ' next. With a picked order of 3, points(5).order = 3 and then points(7).order = 5
@@ -524,9 +501,7 @@ Public Class Pannel_Point
                 f.Redraw_Figure(True, "", False)
 
             Case "appliquer_epaisseur_trait"
-                Dim point_a_selectionner As New Point_Figure
-                point_a_selectionner = f.close_points.points(i)
-                Dim objet_a_changer As New Objet(point_a_selectionner)
+                Dim point_a_selectionner As Point_Figure = f.close_points.points(i)
                 Dim j As Integer = point_a_selectionner.order
                 ' This scan starts at index 1 rather than at the picked order, with the same
                 ' chaining of j.
@@ -541,9 +516,7 @@ Public Class Pannel_Point
                 f.Redraw_Figure(True, "", False)
 
             Case "appliquer_couleur_trait"
-                Dim point_a_selectionner As New Point_Figure
-                point_a_selectionner = f.close_points.points(i)
-                Dim objet_a_changer As New Objet(point_a_selectionner)
+                Dim point_a_selectionner As Point_Figure = f.close_points.points(i)
                 Dim j As Integer = point_a_selectionner.order
                 For k = 1 To f.myfigure.points.Count Step 1
                     If f.myfigure.points(k).order = j Then
@@ -568,8 +541,7 @@ Public Class Pannel_Point
     ''' first clears the previous preview.
     ''' </summary>
     Private Sub Close_Point_i_Mouse_Hover(ByVal i As Integer)
-        Dim f As New Form1
-        f = CType(Me.Parent, Form1)
+        Dim f As Form1 = CType(Me.Parent, Form1)
         f.Refresh()
         Dim p As Point_Figure = f.close_points.points(i)
 
@@ -660,7 +632,7 @@ Public Class Pannel_Point
     ''' one that is not a Form1, is swallowed.
     ''' </summary>
     Private Sub Pannel_Point_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
-        Dim f As New Form1
+        Dim f As Form1
         Try
             f = CType(MDIParent1.ActiveMdiChild, Form1)
             f.PictureBox1.Focus()
