@@ -34,8 +34,7 @@ Public Class Pannel_Point
             Aucun.BorderStyle = BorderStyle.FixedSingle
         End If
         Dim f As Form1 = CType(Me.Parent, Form1)
-        ' 0 converts to False.
-        f.Timer_Clignotant_p.Enabled = 0
+        f.Timer_Clignotant_p.Enabled = False
         f.Refresh()
 
         Dim g As Graphics
@@ -273,10 +272,9 @@ Public Class Pannel_Point
                 f.Show_Saisie_Etiquette(f.point_courant_2, "")
 
             Case "draw_homothetie", "draw_rotation"
-                ' HaveFirstPoint = 0 holds while the flag is False. The first pick fills
-                ' point_courant and the second fills point_courant_2 and sets HaveSecondPoint.
-                ' This tool is not finalised here.
-                If f.HaveFirstPoint = 0 Then
+                ' The first pick fills point_courant and the second fills point_courant_2 and
+                ' sets HaveSecondPoint. This tool is not finalised here.
+                If f.HaveFirstPoint = False Then
                     f.point_courant = f.close_points.points(i)
                     f.Select_Object(New Objet(f.point_courant))
                     f.HaveFirstPoint = True
@@ -288,7 +286,7 @@ Public Class Pannel_Point
 
             Case "draw_sym_p"
                 ' The first pick fills point_courant, and the second pick finalises the object.
-                If f.HaveFirstPoint = 0 Then
+                If f.HaveFirstPoint = False Then
                     f.point_courant = f.close_points.points(i)
                     f.Select_Object(New Objet(f.point_courant))
                     f.HaveFirstPoint = True
@@ -306,7 +304,7 @@ Public Class Pannel_Point
 
             Case "draw_parallele", "draw_perpendiculaire"
                 ' Both picks are stored in point_courant_0, and the second one finalises.
-                If f.HaveFirstPoint = 0 Then
+                If f.HaveFirstPoint = False Then
                     f.point_courant_0 = f.close_points.points(i)
                     f.Draw_Blinking_Point(f.point_courant_0)
                     f.HaveFirstPoint = True
@@ -316,7 +314,7 @@ Public Class Pannel_Point
                 End If
 
             Case "draw_segment", "draw_vecteur", "draw_demi_droite", "draw_droite", "draw_cercle", "draw_milieu", "draw_mediatrice", "mesure_de_distance", "unite"
-                If f.HaveFirstPoint = 0 Then
+                If f.HaveFirstPoint = False Then
                     ' The first pick sets SecondPoint equal to FirstPoint, so the preview starts
                     ' as a zero-length shape until a second point is known.
                     f.point_courant = f.close_points.points(i)
@@ -368,7 +366,7 @@ Public Class Pannel_Point
 
             Case "draw_cercle_3_points", "draw_bissectrice", "draw_triangle", "mesure_d_angle", "draw_polygone", "draw_polygone_r"
 
-                If f.HaveZeroPoint = 0 Then
+                If f.HaveZeroPoint = False Then
                     f.point_courant_0 = f.close_points.points(i)
                     With MDIParent1.type_d_operation
                         Select Case .ToString
@@ -384,7 +382,7 @@ Public Class Pannel_Point
                     f.SecondPoint = f.ZeroPoint
                     f.HaveZeroPoint = True
                 Else
-                    If f.HaveFirstPoint = 0 Then
+                    If f.HaveFirstPoint = False Then
                         f.point_courant = f.close_points.points(i)
                         With MDIParent1.type_d_operation
                             Select Case .ToString
