@@ -23,8 +23,7 @@ Partial Public Class MDIParent1
                 ' The figure is written to a file beside the old one, which it replaces only once
                 ' written whole: a failed write leaves the old file in place, and a file gone from
                 ' disk is written anew.
-                save_figure(Nom_Du_Fichier & "~", Output)
-                My.Computer.FileSystem.MoveFile(Nom_Du_Fichier & "~", Nom_Du_Fichier, True)
+                save_figure(Nom_Du_Fichier, Output)
             Else
                 Dim sauver_sous As New SaveFileDialog
                 sauver_sous.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
@@ -33,8 +32,7 @@ Partial Public Class MDIParent1
                     Dim fichier_cible As String
                     fichier_cible = sauver_sous.FileName
                     ' Written beside and moved over an existing file, as in the in-place save.
-                    save_figure(fichier_cible & "~", Output)
-                    My.Computer.FileSystem.MoveFile(fichier_cible & "~", fichier_cible, True)
+                    save_figure(fichier_cible, Output)
                     ' The title becomes the path only after a successful save, which is what lets
                     ' the next Save skip the dialog.
                     Output.Text = fichier_cible
@@ -58,8 +56,7 @@ Partial Public Class MDIParent1
                 Output = ActiveMdiChild
                 ' An existing file is replaced only once the figure is written whole, so a failed
                 ' write (no figure window open, for one) leaves it in place.
-                save_figure(fichier_cible & "~", Output)
-                My.Computer.FileSystem.MoveFile(fichier_cible & "~", fichier_cible, True)
+                save_figure(fichier_cible, Output)
                 Output.Text = fichier_cible
             Catch ex As Exception
                 MsgBox("Impossible d'enregistrer la figure !")
@@ -71,10 +68,12 @@ Partial Public Class MDIParent1
     ''' Writes the figure as "key : value" lines in a fixed order: header, objects, a '$' separator,
     ''' points, a '&amp;' separator, labels, then the footer. Each value is converted with '&amp;',
     ''' so numbers follow the current culture (1.5 becomes "1,5" under a French culture). The
-    ''' header starts the file afresh and every other field is a separate append call. If an
-    ''' exception is raised partway through, a partial file stays on disk.
+    ''' header starts the file afresh and every other field is a separate append call. The figure
+    ''' is written to a file beside Nom_Du_Fichier, which replaces it only once written whole: if an
+    ''' exception is raised partway through, the old file stays in place.
     ''' </summary>
-    Private Sub save_figure(ByVal Filename As String, ByVal fenetre_figure As GDL.Form1)
+    Private Sub save_figure(ByVal Nom_Du_Fichier As String, ByVal fenetre_figure As GDL.Form1)
+        Dim Filename As String = Nom_Du_Fichier & "~"
         My.Computer.FileSystem.WriteAllText(Filename, "Fichier GDL version 1.5" & vbCrLf, False)
         My.Computer.FileSystem.WriteAllText(Filename, "A ne modifier à la main qu'en connaissance de cause !" & vbCrLf, True)
         My.Computer.FileSystem.WriteAllText(Filename, vbCrLf, True)
@@ -270,6 +269,7 @@ Partial Public Class MDIParent1
         ' The footer is written without a trailing line break, so it is the last characters of the
         ' file.
         My.Computer.FileSystem.WriteAllText(Filename, "Fin de Fichier GDL 1.5", True)
+        My.Computer.FileSystem.MoveFile(Filename, Nom_Du_Fichier, True)
     End Sub
 
     Private Sub ExitToolsStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ExitToolStripMenuItem.Click

@@ -153,8 +153,7 @@ Partial Public Class MDIParent1
                 If Nom_Du_Fichier.Contains(":\") Or Nom_Du_Fichier.StartsWith("/") Then
                     ' The figure is written to a file beside the old one, which it replaces only
                     ' once written whole: a failure in save_figure leaves the old file in place.
-                    save_figure(Nom_Du_Fichier & "~", mychild)
-                    My.Computer.FileSystem.MoveFile(Nom_Du_Fichier & "~", Nom_Du_Fichier, True)
+                    save_figure(Nom_Du_Fichier, mychild)
                 Else
                     Dim saveFile1 As New SaveFileDialog
                     saveFile1.InitialDirectory = My.Computer.FileSystem.SpecialDirectories.MyDocuments
@@ -164,8 +163,7 @@ Partial Public Class MDIParent1
                         MyFileName = saveFile1.FileName
                         ' The dialog's own overwrite prompt has already been answered; an existing
                         ' file is replaced only once the figure is written whole.
-                        save_figure(MyFileName & "~", mychild)
-                        My.Computer.FileSystem.MoveFile(MyFileName & "~", MyFileName, True)
+                        save_figure(MyFileName, mychild)
                         ' Storing the full path as the title sends the next save down the ":\"
                         ' branch.
                         mychild.Text = MyFileName
