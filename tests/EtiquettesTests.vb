@@ -12,12 +12,28 @@ Public Class EtiquettesTests
     End Sub
 
     ''' <summary>
+    ''' The figure's entry box.
+    ''' </summary>
+    Private Shared Function Boite_de_saisie(ByVal w As Fenetre) As Saisie_Etiquette
+        Return GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w.f)
+    End Function
+
+    ''' <summary>
+    ''' Clicks from the figure into a number's box, which opens it for editing.
+    ''' </summary>
+    Private Shared Sub Rouvrir(ByVal w As Fenetre, ByVal t As TextBox)
+        w.f.PictureBox1.Focus()
+        t.Focus()
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Types into the open entry box as the keyboard does: each character replaces the selection,
     ''' then its key comes up; vbCr is Enter, vbBack erases the last character. "-" and "." are the keypad keys,
     ''' "&" the 1 key of a French keyboard.
     ''' </summary>
     Private Shared Sub Taper(ByVal w As Fenetre, ByVal texte As String)
-        Dim t As TextBox = CType(GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w.f), Saisie_Etiquette).TextBox1
+        Dim t As TextBox = Boite_de_saisie(w).TextBox1
         Dim k As Keys
         For Each ch As Char In texte
             If ch = vbCr Then
@@ -85,14 +101,13 @@ Public Class EtiquettesTests
         Using w As New Fenetre
             w.main.TexteToolStripMenuItem.PerformClick()
             w.Clic(200, 150)
-            Dim champ As FieldInfo = GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance)
-            Dim boite As Form = champ.GetValue(w.f)
+            Dim boite As Form = Boite_de_saisie(w)
             boite.Close()
             Application.DoEvents()
             Assert.Equal(0, w.f.myfigure.etiquettes.Count)
             ' The next move ends the cancelled entry, and the click opens a new box.
             w.Clic(300, 200)
-            Assert.NotSame(boite, champ.GetValue(w.f))
+            Assert.NotSame(boite, Boite_de_saisie(w))
             Taper(w, "X" & vbCr)
             Assert.Equal(200.0, CType(w.f.myfigure.etiquettes(1), Etiquette).yy)
         End Using
@@ -105,7 +120,7 @@ Public Class EtiquettesTests
         Using w As New Fenetre
             w.main.TexteToolStripMenuItem.PerformClick()
             w.Clic(200, 150)
-            Dim boite As Form = GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w.f)
+            Dim boite As Form = Boite_de_saisie(w)
             Taper(w, "abc")
             w.Clic(400, 300)
             Assert.True(boite.IsDisposed)
@@ -251,20 +266,14 @@ Public Class EtiquettesTests
             ' In Nombre mode a click into the number's box opens it for editing.
             Dim t As TextBox = w.f.etiquettes(1).Controls(0)
             ' Enter at once keeps the number shown.
-            w.f.PictureBox1.Focus()
-            t.Focus()
-            Application.DoEvents()
+            Rouvrir(w, t)
             Taper(w, vbCr)
             Assert.Equal(7.0, CType(w.f.myfigure.etiquettes(1), Etiquette).nombre)
-            w.f.PictureBox1.Focus()
-            t.Focus()
-            Application.DoEvents()
+            Rouvrir(w, t)
             Taper(w, vbBack & "25" & vbCr)
             Assert.Equal(25.0, CType(w.f.myfigure.etiquettes(1), Etiquette).nombre)
             Assert.Equal(2, w.f.myfigure.etiquettes.Count)
-            w.f.PictureBox1.Focus()
-            t.Focus()
-            Application.DoEvents()
+            Rouvrir(w, t)
             Taper(w, vbBack & vbBack & vbCr)
             Assert.Equal(1, w.f.myfigure.etiquettes.Count)
             Assert.Equal(8.0, CType(w.f.myfigure.etiquettes(1), Etiquette).nombre)
@@ -279,9 +288,7 @@ Public Class EtiquettesTests
             Poser(w, w.main.NombreToolStripMenuItem, 200, 150, "7")
             Poser(w, w.main.NombreToolStripMenuItem, 300, 150, "8")
             Dim t As TextBox = w.f.etiquettes(1).Controls(0)
-            w.f.PictureBox1.Focus()
-            t.Focus()
-            Application.DoEvents()
+            Rouvrir(w, t)
             w.Clic(400, 300)
             Assert.Equal(2, w.f.myfigure.etiquettes.Count)
             Assert.Equal(7.0, CType(w.f.myfigure.etiquettes(1), Etiquette).nombre)
@@ -428,7 +435,7 @@ Public Class EtiquettesTests
             w.Clic(500, 400)
             t.Focus()
             Application.DoEvents()
-            Dim boite As Saisie_Etiquette = GetType(Form1).GetField("mySaisie", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(w.f)
+            Dim boite As Saisie_Etiquette = Boite_de_saisie(w)
             Assert.Equal("x", boite.TextBox1.Text)
         End Using
     End Sub
